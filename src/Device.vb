@@ -16,6 +16,13 @@
         Time
         Hex
         MultiType ' Aggiunto da SOLLERIA (3000): questo parametro viene aggiornato da un altro myParameter, la lista dei tipi viene valorizzato di conseguenza
+        Speed
+        Menu
+        List
+        List_Hex
+        List_Bit
+        List_Hex_Bit
+        ListBinary
     End Enum
 
 

@@ -124,7 +124,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
     'restituisce il valore intero in decine di ci dello stringa inserita nel campo param para
     Public Function ValidatePar(ByVal param As Parameter, ByVal input As String) As Integer
         Select Case param.Type
-            Case Parameter.ParType.Number
+            Case Parameter.ParType.No_Decs
                 Return (Validate_No_Decs(param, input))
             Case Parameter.ParType.Speed
                 Return (Validate_No_Decs(param, input))
@@ -136,7 +136,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                 Return Validate_Two_Decs(param, input)
             Case Parameter.ParType.Three_Decs
                 Return Validate_Three_Decs(param, input)
-            Case Parameter.ParType.Sen_DP_Par
+            Case Parameter.ParType.No_Decs_Temp
                 If (m_TempSensor(Me.Configuration(m_Sen_Par - 1))) Then
                     Return Validate_No_Decs(param, input)
                 Else
@@ -153,7 +153,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                             Return Validate_No_Decs(param, input)
                     End Select
                 End If
-            Case Parameter.ParType.Min_DP_Par
+            Case Parameter.ParType.One_Dec_Temp
                 If (m_TempSensor(Me.Configuration(m_Sen_Par - 1))) Then
                     Return Validate_One_Dec(param, input)
                 Else
@@ -495,7 +495,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
     'formatta la stringa da visualizzare a seconda della tipologia di parmetro
     Public Function FormatPar(ByVal param As Parameter, ByVal value As Integer) As String
         Select Case param.Type
-            Case Parameter.ParType.Number
+            Case Parameter.ParType.No_Decs
                 Return value.ToString()
             Case Parameter.ParType.Speed
                 Return value.ToString()
@@ -507,7 +507,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                 Return String.Format("{0:####0.00}", value / 100)
             Case Parameter.ParType.Three_Decs
                 Return String.Format("{0:####0.000}", value / 1000)
-            Case Parameter.ParType.Sen_DP_Par
+            Case Parameter.ParType.No_Decs_Temp
                 If (m_TempSensor(Me.Configuration(m_Sen_Par - 1))) Then
                     Return value.ToString()
                 Else
@@ -524,7 +524,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                             Return value.ToString()
                     End Select
                 End If
-            Case Parameter.ParType.Min_DP_Par
+            Case Parameter.ParType.One_Dec_Temp
                 If (m_TempSensor(Me.Configuration(m_Sen_Par - 1))) Then
                     Return String.Format("{0:#####0.0}", value / 10)
                 Else

@@ -127,17 +127,17 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Select Case type
             Case Parameter.ParType.Text
                 Return Validate_No_Decs(param, input, defaultValue)
-            Case Parameter.ParType.Int
+            Case Parameter.ParType.No_Decs
                 Return Validate_No_Decs(param, input, defaultValue)
             Case Parameter.ParType.Hex
                 Return ValidateHex(param, input, defaultValue)
-            Case Parameter.ParType.OneDec
+            Case Parameter.ParType.One_Dec
                 Return Validate_One_Dec(param, input, defaultValue)
-            Case Parameter.ParType.TwoDecs
+            Case Parameter.ParType.Two_Decs
                 Return Validate_Two_Decs(param, input, defaultValue)
-            Case Parameter.ParType.ThreeDecs
+            Case Parameter.ParType.Three_Decs
                 Return Validate_Three_Decs(param, input, defaultValue)
-            Case Parameter.ParType.TempNoDec
+            Case Parameter.ParType.No_Decs_Temp
                 If (Not S Is Nothing) Then
                     If (S.TempSensor(Configuration(S.Index - 1) - CType(Misc.ActDevice.Parameters(S.Index - 1), Parameter).Min)) Then
                         Return Validate_No_Decs(param, input, defaultValue)
@@ -158,7 +158,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                 Else
                     Return Validate_No_Decs(param, input, defaultValue)
                 End If
-            Case Parameter.ParType.TempOneDec
+            Case Parameter.ParType.One_Dec_Temp
                 If (Not S Is Nothing) Then
                     If (S.TempSensor(Configuration(S.Index - 1) - CType(Misc.ActDevice.Parameters(S.Index - 1), Parameter).Min)) Then
                         Return Validate_One_Dec(param, input, defaultValue)
@@ -573,17 +573,17 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Select Case type
             Case Parameter.ParType.Text
                 Return ""
-            Case Parameter.ParType.Int
+            Case Parameter.ParType.No_Decs
                 Return value.ToString()
             Case Parameter.ParType.Hex
                 Return Hex(value)
-            Case Parameter.ParType.OneDec
+            Case Parameter.ParType.One_Dec
                 Return String.Format("{0:#####0.0}", value / 10.0!)
-            Case Parameter.ParType.TwoDecs
+            Case Parameter.ParType.Two_Decs
                 Return String.Format("{0:####0.00}", value / 100.0!)
-            Case Parameter.ParType.ThreeDecs
+            Case Parameter.ParType.Three_Decs
                 Return String.Format("{0:####0.000}", value / 1000.0!)
-            Case Parameter.ParType.TempNoDec
+            Case Parameter.ParType.No_Decs_Temp
                 If (Not S Is Nothing) Then
                     If (S.TempSensor(Configuration(S.Index - 1) - CType(Misc.ActDevice.Parameters(S.Index - 1), Parameter).Min)) Then
                         Return value.ToString()
@@ -604,7 +604,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                 Else
                     Return value.ToString()
                 End If
-            Case Parameter.ParType.TempOneDec
+            Case Parameter.ParType.One_Dec_Temp
                 If (Not S Is Nothing) Then
                     If (S.TempSensor(Configuration(S.Index - 1) - CType(Misc.ActDevice.Parameters(S.Index - 1), Parameter).Min)) Then
                         Return String.Format("{0:#####0.0}", value / 10.0!)
@@ -835,13 +835,13 @@ Imports System.Runtime.Serialization.Formatters.Binary
             Return defaultValue
         End If
         Select Case (type)
-            Case Parameter.ParType.Int
+            Case Parameter.ParType.No_Decs
                 Return Validate_No_Decs(sp, input, s1, defaultValue)
-            Case Parameter.ParType.OneDec
+            Case Parameter.ParType.One_Dec
                 Return Validate_One_Dec(sp, input, s1, defaultValue)
-            Case Parameter.ParType.TwoDecs
+            Case Parameter.ParType.Two_Decs
                 Return Validate_Two_Decs(sp, input, s1, defaultValue)
-            Case Parameter.ParType.ThreeDecs
+            Case Parameter.ParType.Three_Decs
                 Return Validate_Three_Decs(sp, input, s1, defaultValue)
             Case Parameter.ParType.Time
                 Return Validate_Time(sp, input, s1, defaultValue)
@@ -851,13 +851,13 @@ Imports System.Runtime.Serialization.Formatters.Binary
     End Function
     Private Function FormatMultiType(ByVal typ As Parameter.ParType, ByVal value As Integer) As String
         Select Case typ
-            Case Parameter.ParType.Int
+            Case Parameter.ParType.No_Decs
                 Return value.ToString()
-            Case Parameter.ParType.OneDec
+            Case Parameter.ParType.One_Dec
                 Return String.Format("{0:#####0.0}", value / 10.0!)
-            Case Parameter.ParType.TwoDecs
+            Case Parameter.ParType.Two_Decs
                 Return String.Format("{0:####0.00}", value / 100.0!)
-            Case Parameter.ParType.ThreeDecs
+            Case Parameter.ParType.Three_Decs
                 Return String.Format("{0:####0.000}", value / 1000.0!)
             Case Parameter.ParType.Time
                 Return String.Format("{0:00}", value \ 60) & "." & String.Format("{0:00}", (value Mod 60))

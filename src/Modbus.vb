@@ -19,7 +19,7 @@ Public Class Modbus
     Private mySettings As ProtocolSettings
     Private myProtocol As Protocol
     Private myCOM As Integer = 1
-    Private myBaudRate As ProtocolSettings.ProtocolBaudrate = ProtocolSettings.ProtocolBaudrate.Baud115200
+    Private myBaudRate As ProtocolSettings.ProtocolBaudrate = ProtocolSettings.ProtocolBaudrate.B_115200
     Private mySlaveID As Byte = 1
 
 #Region "Device ID Declaration"

@@ -11,11 +11,11 @@ Module ModuleMain
         ' The UI culture must be set before FormMain is created so its resources load in the
         ' chosen language.
         Select Case (Settings.Instance.Language)
-            Case Settings.LanguageEnum.Germany
+            Case Settings.LanguageEnum.Deutsch
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("de-DE", True)
             Case Settings.LanguageEnum.English
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-US", True)
-            Case Settings.LanguageEnum.Italy
+            Case Settings.LanguageEnum.Italiano
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("it-IT", True)
             Case Else
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-US", True)

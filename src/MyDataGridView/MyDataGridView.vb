@@ -2,6 +2,21 @@ Namespace MyDataGridView
     Class MyDataGridView
         Inherits DataGridView
 
+        ''' <summary>
+        ''' Worked out from the first displayed row and column, since Mono's DataGridView only
+        ''' keeps the cell last assigned here, Nothing until then.
+        ''' </summary>
+        Public Shadows Property FirstDisplayedCell() As DataGridViewCell
+            Get
+                If FirstDisplayedScrollingRowIndex < 0 OrElse FirstDisplayedScrollingColumnIndex < 0 Then Return Nothing
+                Return Rows(FirstDisplayedScrollingRowIndex).Cells(FirstDisplayedScrollingColumnIndex)
+            End Get
+            Set(ByVal value As DataGridViewCell)
+                FirstDisplayedScrollingRowIndex = value.RowIndex
+                FirstDisplayedScrollingColumnIndex = value.ColumnIndex
+            End Set
+        End Property
+
         Protected Overrides Sub OnRowPostPaint(ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs)
 
             'Copio numero di riga ed eseguo un padding con 0 in modo da farlo risultare lungo quanto il numero di righe
