@@ -16,6 +16,9 @@ Partial Class FormMain
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.MenuMain = New System.Windows.Forms.MenuStrip()
+        Me.MenuConfigurations = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuOpenConfiguration = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuSaveConfiguration = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuSetDevice = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuLanguage = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuEnglish = New System.Windows.Forms.ToolStripMenuItem()
@@ -24,20 +27,51 @@ Partial Class FormMain
         Me.TopPanel = New System.Windows.Forms.Panel()
         Me.LblDevice = New System.Windows.Forms.Label()
         Me.ComboDevice = New PelraBex.NoWheelCombobox()
+        Me.SplitValues = New System.Windows.Forms.SplitContainer()
+        Me.GridParameters = New PelraBex.MyDataGridView.MyDataGridView()
+        Me.ColParName = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.ColParBitmap = New System.Windows.Forms.DataGridViewImageColumn()
+        Me.ColParValue = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.GridSetPoints = New PelraBex.MyDataGridView.MyDataGridView()
+        Me.ColSpName = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.ColSpValue = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DialogOpenConfiguration = New System.Windows.Forms.OpenFileDialog()
+        Me.DialogSaveConfiguration = New System.Windows.Forms.SaveFileDialog()
         Me.StatusMain = New System.Windows.Forms.StatusStrip()
         Me.StatusLabel = New System.Windows.Forms.ToolStripStatusLabel()
         Me.MenuMain.SuspendLayout()
         Me.TopPanel.SuspendLayout()
+        Me.SplitValues.Panel1.SuspendLayout()
+        Me.SplitValues.Panel2.SuspendLayout()
+        Me.SplitValues.SuspendLayout()
+        CType(Me.GridParameters, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.GridSetPoints, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.StatusMain.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuMain
         '
-        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuSetDevice, Me.MenuLanguage})
+        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuConfigurations, Me.MenuSetDevice, Me.MenuLanguage})
         Me.MenuMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuMain.Name = "MenuMain"
         Me.MenuMain.Size = New System.Drawing.Size(900, 24)
         Me.MenuMain.TabIndex = 0
+        '
+        'MenuConfigurations
+        '
+        Me.MenuConfigurations.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuOpenConfiguration, Me.MenuSaveConfiguration})
+        Me.MenuConfigurations.Name = "MenuConfigurations"
+        Me.MenuConfigurations.Text = "Configurations"
+        '
+        'MenuOpenConfiguration
+        '
+        Me.MenuOpenConfiguration.Name = "MenuOpenConfiguration"
+        Me.MenuOpenConfiguration.Text = "Open..."
+        '
+        'MenuSaveConfiguration
+        '
+        Me.MenuSaveConfiguration.Name = "MenuSaveConfiguration"
+        Me.MenuSaveConfiguration.Text = "Save..."
         '
         'MenuSetDevice
         '
@@ -91,6 +125,77 @@ Partial Class FormMain
         Me.ComboDevice.Size = New System.Drawing.Size(180, 21)
         Me.ComboDevice.TabIndex = 0
         '
+        'SplitValues
+        '
+        Me.SplitValues.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SplitValues.Location = New System.Drawing.Point(0, 58)
+        Me.SplitValues.Name = "SplitValues"
+        Me.SplitValues.Panel1.Controls.Add(Me.GridParameters)
+        Me.SplitValues.Panel2.Controls.Add(Me.GridSetPoints)
+        Me.SplitValues.Size = New System.Drawing.Size(900, 520)
+        Me.SplitValues.SplitterDistance = 500
+        Me.SplitValues.TabIndex = 2
+        '
+        'GridParameters
+        '
+        Me.GridParameters.AllowUserToAddRows = False
+        Me.GridParameters.AllowUserToDeleteRows = False
+        Me.GridParameters.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.GridParameters.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ColParName, Me.ColParBitmap, Me.ColParValue})
+        Me.GridParameters.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.GridParameters.Name = "GridParameters"
+        Me.GridParameters.TabIndex = 0
+        '
+        'ColParName
+        '
+        Me.ColParName.HeaderText = "Parameters"
+        Me.ColParName.Name = "ColParName"
+        Me.ColParName.ReadOnly = True
+        '
+        'ColParBitmap
+        '
+        Me.ColParBitmap.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
+        Me.ColParBitmap.Image = New System.Drawing.Bitmap(1, 1)
+        Me.ColParBitmap.HeaderText = ""
+        Me.ColParBitmap.Name = "ColParBitmap"
+        Me.ColParBitmap.ReadOnly = True
+        Me.ColParBitmap.Width = 70
+        '
+        'ColParValue
+        '
+        Me.ColParValue.HeaderText = "Value"
+        Me.ColParValue.Name = "ColParValue"
+        '
+        'GridSetPoints
+        '
+        Me.GridSetPoints.AllowUserToAddRows = False
+        Me.GridSetPoints.AllowUserToDeleteRows = False
+        Me.GridSetPoints.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.GridSetPoints.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ColSpName, Me.ColSpValue})
+        Me.GridSetPoints.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.GridSetPoints.Name = "GridSetPoints"
+        Me.GridSetPoints.TabIndex = 0
+        '
+        'ColSpName
+        '
+        Me.ColSpName.HeaderText = "SetPoints"
+        Me.ColSpName.Name = "ColSpName"
+        Me.ColSpName.ReadOnly = True
+        '
+        'ColSpValue
+        '
+        Me.ColSpValue.HeaderText = "Value"
+        Me.ColSpValue.Name = "ColSpValue"
+        '
+        'DialogOpenConfiguration
+        '
+        Me.DialogOpenConfiguration.Filter = "Configurations (*.cfg)|*.cfg|*.*|*.*"
+        '
+        'DialogSaveConfiguration
+        '
+        Me.DialogSaveConfiguration.DefaultExt = "cfg"
+        Me.DialogSaveConfiguration.Filter = "Configurations (*.cfg)|*.cfg"
+        '
         'StatusMain
         '
         Me.StatusMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusLabel})
@@ -109,6 +214,7 @@ Partial Class FormMain
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(900, 600)
+        Me.Controls.Add(Me.SplitValues)
         Me.Controls.Add(Me.TopPanel)
         Me.Controls.Add(Me.StatusMain)
         Me.Controls.Add(Me.MenuMain)
@@ -119,6 +225,11 @@ Partial Class FormMain
         Me.MenuMain.ResumeLayout(False)
         Me.MenuMain.PerformLayout()
         Me.TopPanel.ResumeLayout(False)
+        Me.SplitValues.Panel1.ResumeLayout(False)
+        Me.SplitValues.Panel2.ResumeLayout(False)
+        Me.SplitValues.ResumeLayout(False)
+        CType(Me.GridParameters, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.GridSetPoints, System.ComponentModel.ISupportInitialize).EndInit()
         Me.StatusMain.ResumeLayout(False)
         Me.StatusMain.PerformLayout()
         Me.ResumeLayout(False)
@@ -126,6 +237,9 @@ Partial Class FormMain
 
     End Sub
     Friend WithEvents MenuMain As System.Windows.Forms.MenuStrip
+    Friend WithEvents MenuConfigurations As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuOpenConfiguration As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveConfiguration As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuSetDevice As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuLanguage As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEnglish As System.Windows.Forms.ToolStripMenuItem
@@ -134,6 +248,16 @@ Partial Class FormMain
     Friend WithEvents TopPanel As System.Windows.Forms.Panel
     Friend WithEvents LblDevice As System.Windows.Forms.Label
     Friend WithEvents ComboDevice As PelraBex.NoWheelCombobox
+    Friend WithEvents SplitValues As System.Windows.Forms.SplitContainer
+    Friend WithEvents GridParameters As PelraBex.MyDataGridView.MyDataGridView
+    Friend WithEvents ColParName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColParBitmap As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents ColParValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GridSetPoints As PelraBex.MyDataGridView.MyDataGridView
+    Friend WithEvents ColSpName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColSpValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DialogOpenConfiguration As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents DialogSaveConfiguration As System.Windows.Forms.SaveFileDialog
     Friend WithEvents StatusMain As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripStatusLabel
 End Class

@@ -81,6 +81,34 @@ Public Class Configuration
         m_Modified = True
     End Sub
 
+    ''' <summary>
+    ''' Reads back a file that Save wrote: the device name, then the P_k and SP_k values in order,
+    ''' Modified False. A file that can't be read so sets CorruptedFile.
+    ''' </summary>
+    Public Sub New(ByVal filePath As String)
+        Try
+            Dim lines() As String = File.ReadAllLines(filePath)
+            Dim pars As New Collections.Generic.List(Of Int32)
+            Dim sps As New Collections.Generic.List(Of Int32)
+            If Not lines(0).StartsWith("Device =" + Chr(9)) Then Throw New FormatException(lines(0))
+            m_DeviceName = lines(0).Substring(9)
+            For k As Int32 = 1 To lines.Length - 1
+                Dim f() As String = lines(k).Split(Chr(9))
+                If f.Length = 2 AndAlso f(0) = "P_" + pars.Count.ToString Then
+                    pars.Add(Int32.Parse(f(1)))
+                ElseIf f.Length = 2 AndAlso f(0) = "SP_" + sps.Count.ToString Then
+                    sps.Add(Int32.Parse(f(1)))
+                Else
+                    Throw New FormatException(lines(k))
+                End If
+            Next k
+            m_Parameters = pars.ToArray()
+            m_SetPoints = sps.ToArray()
+        Catch ex As Exception
+            m_CorruptedFile = True
+        End Try
+    End Sub
+
     Public Sub Save(ByVal filePath As String)
         Dim sw As New StreamWriter(filePath)
         ' Each line is a key, a tab and a value, e.g. "P_0", tab, "5".

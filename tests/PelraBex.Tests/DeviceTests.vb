@@ -12,7 +12,7 @@ Public Class DeviceTests
     ''' <summary>
     ''' Parameters 0 sensor list (tcK is a temperature sensor), 1 D.P., then the given types.
     ''' </summary>
-    Private Shared Sub AddParameters(ByVal dev As Device, ByVal ParamArray types() As Parameter.ParType)
+    Friend Shared Sub AddParameters(ByVal dev As Device, ByVal ParamArray types() As Parameter.ParType)
         dev.Parameters.Add(New Parameter(dev, "Sensor", "tcK;Pt100;Lin"))
         dev.Parameters.Add(New Parameter(dev, "DP", Parameter.ParType.No_Decs, 0, 3))
         For Each t As Parameter.ParType In types
@@ -88,7 +88,9 @@ Public Class DeviceTests
             .Language = Settings.LanguageEnum.Italiano
             .Device = "Oven"
             .Size = New Integer() {800, 600}
-            .LastConfiguration = Path.Combine(Misc.DevicePath, "missing.cfg")
+            File.WriteAllText(Misc.DevicePath & "last.cfg", "")
+            .LastConfiguration = Misc.DevicePath & "last.cfg"
+            .LastConfiguration = Misc.DevicePath & "missing.cfg"
         End With
         Settings.SaveSettings()
         Settings.Instance.COM = 1
@@ -101,7 +103,7 @@ Public Class DeviceTests
             Assert.Equal("Oven", .Device)
             Assert.Equal({800, 600}, .Size)
             ' Only a file that is there is kept.
-            Assert.Equal("", .LastConfiguration)
+            Assert.Equal(Misc.DevicePath & "last.cfg", .LastConfiguration)
         End With
     End Sub
 
