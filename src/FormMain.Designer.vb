@@ -27,6 +27,20 @@ Partial Class FormMain
         Me.TopPanel = New System.Windows.Forms.Panel()
         Me.LblDevice = New System.Windows.Forms.Label()
         Me.ComboDevice = New PelraBex.NoWheelCombobox()
+        Me.LblCOM = New System.Windows.Forms.Label()
+        Me.ComboCOM = New PelraBex.NoWheelCombobox()
+        Me.LblBaudRate = New System.Windows.Forms.Label()
+        Me.ComboBaudRate = New PelraBex.NoWheelCombobox()
+        Me.CheckAuto = New System.Windows.Forms.CheckBox()
+        Me.LblSlaveID = New System.Windows.Forms.Label()
+        Me.NumSlaveID = New System.Windows.Forms.NumericUpDown()
+        Me.BtnRead = New System.Windows.Forms.Button()
+        Me.BtnWrite = New System.Windows.Forms.Button()
+        Me.BtnStart = New System.Windows.Forms.Button()
+        Me.GridProcesses = New PelraBex.MyDataGridView.MyDataGridView()
+        Me.ColProcName = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.ColProcValue = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.TimerProcesses = New System.Windows.Forms.Timer(Me.components)
         Me.SplitValues = New System.Windows.Forms.SplitContainer()
         Me.GridParameters = New PelraBex.MyDataGridView.MyDataGridView()
         Me.ColParName = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -46,6 +60,8 @@ Partial Class FormMain
         Me.SplitValues.SuspendLayout()
         CType(Me.GridParameters, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.GridSetPoints, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.GridProcesses, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.NumSlaveID, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.StatusMain.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -103,6 +119,16 @@ Partial Class FormMain
         '
         Me.TopPanel.Controls.Add(Me.LblDevice)
         Me.TopPanel.Controls.Add(Me.ComboDevice)
+        Me.TopPanel.Controls.Add(Me.LblCOM)
+        Me.TopPanel.Controls.Add(Me.ComboCOM)
+        Me.TopPanel.Controls.Add(Me.LblBaudRate)
+        Me.TopPanel.Controls.Add(Me.ComboBaudRate)
+        Me.TopPanel.Controls.Add(Me.CheckAuto)
+        Me.TopPanel.Controls.Add(Me.LblSlaveID)
+        Me.TopPanel.Controls.Add(Me.NumSlaveID)
+        Me.TopPanel.Controls.Add(Me.BtnRead)
+        Me.TopPanel.Controls.Add(Me.BtnWrite)
+        Me.TopPanel.Controls.Add(Me.BtnStart)
         Me.TopPanel.Dock = System.Windows.Forms.DockStyle.Top
         Me.TopPanel.Location = New System.Drawing.Point(0, 24)
         Me.TopPanel.Name = "TopPanel"
@@ -132,6 +158,7 @@ Partial Class FormMain
         Me.SplitValues.Name = "SplitValues"
         Me.SplitValues.Panel1.Controls.Add(Me.GridParameters)
         Me.SplitValues.Panel2.Controls.Add(Me.GridSetPoints)
+        Me.SplitValues.Panel2.Controls.Add(Me.GridProcesses)
         Me.SplitValues.Size = New System.Drawing.Size(900, 520)
         Me.SplitValues.SplitterDistance = 500
         Me.SplitValues.TabIndex = 2
@@ -196,6 +223,112 @@ Partial Class FormMain
         Me.DialogSaveConfiguration.DefaultExt = "cfg"
         Me.DialogSaveConfiguration.Filter = "Configurations (*.cfg)|*.cfg"
         '
+        'LblCOM
+        '
+        Me.LblCOM.Location = New System.Drawing.Point(255, 6)
+        Me.LblCOM.Name = "LblCOM"
+        Me.LblCOM.Size = New System.Drawing.Size(35, 21)
+        Me.LblCOM.Text = "COM"
+        Me.LblCOM.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'ComboCOM
+        '
+        Me.ComboCOM.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ComboCOM.Location = New System.Drawing.Point(290, 6)
+        Me.ComboCOM.Name = "ComboCOM"
+        Me.ComboCOM.Size = New System.Drawing.Size(50, 21)
+        Me.ComboCOM.TabIndex = 1
+        '
+        'LblBaudRate
+        '
+        Me.LblBaudRate.Location = New System.Drawing.Point(350, 6)
+        Me.LblBaudRate.Name = "LblBaudRate"
+        Me.LblBaudRate.Size = New System.Drawing.Size(60, 21)
+        Me.LblBaudRate.Text = "Baudrate"
+        Me.LblBaudRate.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'ComboBaudRate
+        '
+        Me.ComboBaudRate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ComboBaudRate.Location = New System.Drawing.Point(410, 6)
+        Me.ComboBaudRate.Name = "ComboBaudRate"
+        Me.ComboBaudRate.Size = New System.Drawing.Size(85, 21)
+        Me.ComboBaudRate.TabIndex = 2
+        '
+        'CheckAuto
+        '
+        Me.CheckAuto.Location = New System.Drawing.Point(503, 6)
+        Me.CheckAuto.Name = "CheckAuto"
+        Me.CheckAuto.Size = New System.Drawing.Size(55, 21)
+        Me.CheckAuto.TabIndex = 3
+        Me.CheckAuto.Text = "Auto"
+        '
+        'LblSlaveID
+        '
+        Me.LblSlaveID.Location = New System.Drawing.Point(560, 6)
+        Me.LblSlaveID.Name = "LblSlaveID"
+        Me.LblSlaveID.Size = New System.Drawing.Size(55, 21)
+        Me.LblSlaveID.Text = "Slave ID"
+        Me.LblSlaveID.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'NumSlaveID
+        '
+        Me.NumSlaveID.Location = New System.Drawing.Point(615, 6)
+        Me.NumSlaveID.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
+        Me.NumSlaveID.Name = "NumSlaveID"
+        Me.NumSlaveID.Size = New System.Drawing.Size(50, 21)
+        Me.NumSlaveID.TabIndex = 4
+        '
+        'BtnRead
+        '
+        Me.BtnRead.Location = New System.Drawing.Point(680, 5)
+        Me.BtnRead.Name = "BtnRead"
+        Me.BtnRead.Size = New System.Drawing.Size(70, 23)
+        Me.BtnRead.TabIndex = 5
+        Me.BtnRead.Text = "READ"
+        '
+        'BtnWrite
+        '
+        Me.BtnWrite.Location = New System.Drawing.Point(755, 5)
+        Me.BtnWrite.Name = "BtnWrite"
+        Me.BtnWrite.Size = New System.Drawing.Size(70, 23)
+        Me.BtnWrite.TabIndex = 6
+        Me.BtnWrite.Text = "WRITE"
+        '
+        'BtnStart
+        '
+        Me.BtnStart.Location = New System.Drawing.Point(830, 5)
+        Me.BtnStart.Name = "BtnStart"
+        Me.BtnStart.Size = New System.Drawing.Size(65, 23)
+        Me.BtnStart.TabIndex = 7
+        Me.BtnStart.Text = "START"
+        '
+        'GridProcesses
+        '
+        Me.GridProcesses.AllowUserToAddRows = False
+        Me.GridProcesses.AllowUserToDeleteRows = False
+        Me.GridProcesses.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.GridProcesses.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ColProcName, Me.ColProcValue})
+        Me.GridProcesses.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.GridProcesses.Name = "GridProcesses"
+        Me.GridProcesses.ReadOnly = True
+        Me.GridProcesses.Size = New System.Drawing.Size(396, 150)
+        Me.GridProcesses.TabIndex = 1
+        '
+        'ColProcName
+        '
+        Me.ColProcName.HeaderText = "Processes"
+        Me.ColProcName.Name = "ColProcName"
+        '
+        'ColProcValue
+        '
+        Me.ColProcValue.HeaderText = "Value"
+        Me.ColProcValue.Name = "ColProcValue"
+        '
+        'TimerProcesses
+        '
+        Me.TimerProcesses.Interval = 500
+        '
         'StatusMain
         '
         Me.StatusMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusLabel})
@@ -213,7 +346,7 @@ Partial Class FormMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(900, 600)
+        Me.ClientSize = New System.Drawing.Size(1000, 600)
         Me.Controls.Add(Me.SplitValues)
         Me.Controls.Add(Me.TopPanel)
         Me.Controls.Add(Me.StatusMain)
@@ -230,6 +363,8 @@ Partial Class FormMain
         Me.SplitValues.ResumeLayout(False)
         CType(Me.GridParameters, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.GridSetPoints, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.GridProcesses, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.NumSlaveID, System.ComponentModel.ISupportInitialize).EndInit()
         Me.StatusMain.ResumeLayout(False)
         Me.StatusMain.PerformLayout()
         Me.ResumeLayout(False)
@@ -258,6 +393,20 @@ Partial Class FormMain
     Friend WithEvents ColSpValue As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DialogOpenConfiguration As System.Windows.Forms.OpenFileDialog
     Friend WithEvents DialogSaveConfiguration As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents LblCOM As System.Windows.Forms.Label
+    Friend WithEvents ComboCOM As PelraBex.NoWheelCombobox
+    Friend WithEvents LblBaudRate As System.Windows.Forms.Label
+    Friend WithEvents ComboBaudRate As PelraBex.NoWheelCombobox
+    Friend WithEvents CheckAuto As System.Windows.Forms.CheckBox
+    Friend WithEvents LblSlaveID As System.Windows.Forms.Label
+    Friend WithEvents NumSlaveID As System.Windows.Forms.NumericUpDown
+    Friend WithEvents BtnRead As System.Windows.Forms.Button
+    Friend WithEvents BtnWrite As System.Windows.Forms.Button
+    Friend WithEvents BtnStart As System.Windows.Forms.Button
+    Friend WithEvents GridProcesses As PelraBex.MyDataGridView.MyDataGridView
+    Friend WithEvents ColProcName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColProcValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TimerProcesses As System.Windows.Forms.Timer
     Friend WithEvents StatusMain As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripStatusLabel
 End Class

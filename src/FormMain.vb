@@ -1,11 +1,19 @@
 Imports System.IO
+Imports Protocollo
 
 ''' <summary>
 ''' The main window: picks the current device (Misc.ActDevice) among the files of
 ''' Misc.DevicePath, shows and takes the values of its Configuration, keeps them in configuration
-''' files, opens the device editor and chooses the language of the next start.
+''' files, reads and writes them in the controller and follows its processes, opens the device
+''' editor and chooses the language of the next start.
 ''' </summary>
 Public Class FormMain
+
+    ''' <summary>
+    ''' The connection to the controller for the current device; Nothing until Read, Write or
+    ''' START connects, and again when the device changes.
+    ''' </summary>
+    Private link As Modbus
 
     ''' <summary>
     ''' Set while the device list is chosen from code for a device that is already loaded.
@@ -23,6 +31,24 @@ Public Class FormMain
         ColParValue.HeaderText = My.Resources.Messages.Value
         ColSpValue.HeaderText = My.Resources.Messages.Value
         StatusLabel.Text = My.Resources.Messages.Status_colon_Ready
+        ColProcName.HeaderText = My.Resources.Messages.Processes
+        ColProcValue.HeaderText = My.Resources.Messages.Value
+        LblCOM.Text = My.Resources.Messages.COM
+        LblBaudRate.Text = My.Resources.Messages.Baudrate
+        LblSlaveID.Text = My.Resources.Messages.SlaveID
+        BtnRead.Text = My.Resources.Messages.Read
+        BtnWrite.Text = My.Resources.Messages.Write
+        BtnStart.Text = My.Resources.Messages.START
+        For com As Integer = 1 To 16
+            ComboCOM.Items.Add(com)
+        Next
+        For Each rate As ProtocolSettings.ProtocolBaudrate In [Enum].GetValues(GetType(ProtocolSettings.ProtocolBaudrate))
+            ComboBaudRate.Items.Add(rate)
+        Next
+        ComboCOM.SelectedItem = s.COM
+        ComboBaudRate.SelectedItem = s.BaudRate
+        CheckAuto.Checked = s.AutoBaudRate
+        NumSlaveID.Value = Math.Max(0, Math.Min(255, s.ID))
         CheckLanguage()
         ' The device editor lists this folder, so it has to be there.
         Directory.CreateDirectory(Misc.DevicePath)
@@ -47,6 +73,7 @@ Public Class FormMain
     Private Sub ComboDevice_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboDevice.SelectedIndexChanged
         If ComboDevice.SelectedIndex < 0 OrElse keepDevice Then Exit Sub
         AskToSave()
+        Disconnect()
         Misc.ActDevice = Device.LoadDevice(CStr(ComboDevice.SelectedItem))
         Settings.Instance.Device = CStr(ComboDevice.SelectedItem)
         ShowDevice()
@@ -59,8 +86,12 @@ Public Class FormMain
     Friend Sub ShowDevice()
         GridParameters.Rows.Clear()
         GridSetPoints.Rows.Clear()
+        GridProcesses.Rows.Clear()
         Dim dev As Device = Misc.ActDevice
         If dev Is Nothing OrElse dev.Configuration Is Nothing Then Exit Sub
+        For Each proc As Process In dev.Processes
+            GridProcesses.Rows(GridProcesses.Rows.Add(proc.Name)).DefaultCellStyle.ForeColor = proc.LineColor
+        Next
         For i As Integer = 0 To dev.Parameters.Count - 1
             Dim p As Parameter = CType(dev.Parameters(i), Parameter)
             If p.Type <> Parameter.ParType.Undefined AndAlso Not p.IsReadOnly AndAlso Not p.IsWriteOnly Then
@@ -137,6 +168,7 @@ Public Class FormMain
             Else
                 conf(i) = CType(dev, DeviceFamily1).ValidatePar(p, text)
             End If
+            If link IsNot Nothing AndAlso Not link.WriteParameter(i, conf(i)) Then MsgBox(My.Resources.Messages.ErrorWritingParameter, MsgBoxStyle.Exclamation)
         Else
             Dim sp As SetPoint = CType(dev.SetPoints(i), SetPoint)
             If TypeOf dev Is DeviceFamily2 Then
@@ -144,6 +176,7 @@ Public Class FormMain
             Else
                 conf.SetPoints(i) = CType(dev, DeviceFamily1).ValidateSetPoint(sp, text)
             End If
+            If link IsNot Nothing AndAlso Not link.WriteSetPoint(i, CShort(conf.SetPoints(i))) Then MsgBox(My.Resources.Messages.ErrorWritingSetpoint, MsgBoxStyle.Exclamation)
         End If
         ShowValues()
     End Sub
@@ -187,6 +220,7 @@ Public Class FormMain
             MsgBox(My.Resources.Messages.WrongConfFile, MsgBoxStyle.Exclamation)
             Return False
         End If
+        Disconnect()
         Misc.ActDevice = Device.LoadDevice(conf)
         Settings.Instance.Device = conf.DeviceName
         Settings.Instance.LastConfiguration = filePath
@@ -196,6 +230,152 @@ Public Class FormMain
         ShowDevice()
         Return True
     End Function
+
+    ''' <summary>
+    ''' Connects to the controller of the current device where there is no connection yet: with
+    ''' Auto, every COM and baud rate offered is tried until one answers, and kept in Settings.
+    ''' </summary>
+    Private Function Connect() As Boolean
+        If link IsNot Nothing Then Return True
+        If Misc.ActDevice Is Nothing OrElse Misc.ActDevice.Configuration Is Nothing Then Return False
+        Dim s As Settings = Settings.Instance
+        Dim newLink As New Modbus(Misc.ActDevice)
+        newLink.SlaveID = CByte(s.ID)
+        Dim result As Modbus.TestResult = Modbus.TestResult.No_Reply
+        If s.AutoBaudRate Then
+            StatusLabel.Text = My.Resources.Messages.COMscanning
+            StatusMain.Refresh()
+            For Each com As Integer In ComboCOM.Items
+                For Each rate As ProtocolSettings.ProtocolBaudrate In ComboBaudRate.Items
+                    result = newLink.AutoBaudRate(com, rate)
+                    If result = Modbus.TestResult.OK Then
+                        ComboCOM.SelectedItem = com
+                        ComboBaudRate.SelectedItem = rate
+                        Exit For
+                    End If
+                Next
+                If result = Modbus.TestResult.OK Then Exit For
+            Next
+        Else
+            result = newLink.AutoBaudRate(s.COM, s.BaudRate)
+        End If
+        If result = Modbus.TestResult.No_Reply Then
+            StatusLabel.Text = My.Resources.Messages.NoConnection
+        ElseIf result = Modbus.TestResult.Com_error Then
+            StatusLabel.Text = My.Resources.Messages.Status_colon_SerialPortError
+        Else
+            link = newLink
+            StatusLabel.Text = My.Resources.Messages.Status_colon_Ready
+            For i As Integer = 0 To Misc.ActDevice.IdWords.Count - 1
+                If link.DevTypeRead(i)(0) <> CType(Misc.ActDevice.IdWords(i), IdWord).Value Then
+                    MsgBox("The controller doesn't seem to be the selected device.", MsgBoxStyle.Exclamation, My.Resources.Messages.Warning)
+                    Exit For
+                End If
+            Next
+        End If
+        Return link IsNot Nothing
+    End Function
+
+    Private Sub Disconnect()
+        StopReading()
+        link = Nothing
+    End Sub
+
+    Private Sub ComboCOM_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboCOM.SelectedIndexChanged
+        Settings.Instance.COM = CInt(ComboCOM.SelectedItem)
+        If link IsNot Nothing Then link.COM = Settings.Instance.COM
+    End Sub
+
+    Private Sub ComboBaudRate_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBaudRate.SelectedIndexChanged
+        Settings.Instance.BaudRate = CType(ComboBaudRate.SelectedItem, ProtocolSettings.ProtocolBaudrate)
+        If link IsNot Nothing Then link.BaudRate = Settings.Instance.BaudRate
+    End Sub
+
+    Private Sub CheckAuto_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckAuto.CheckedChanged
+        Settings.Instance.AutoBaudRate = CheckAuto.Checked
+    End Sub
+
+    Private Sub NumSlaveID_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumSlaveID.ValueChanged
+        Settings.Instance.ID = CInt(NumSlaveID.Value)
+        If link IsNot Nothing Then link.SlaveID = CByte(Settings.Instance.ID)
+    End Sub
+
+    ''' <summary>
+    ''' Reads every parameter that isn't write-only and every visible setpoint.
+    ''' </summary>
+    Private Sub BtnRead_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnRead.Click
+        If Not Connect() Then Exit Sub
+        Dim dev As Device = Misc.ActDevice
+        If link.ReadParameters() AndAlso link.ReadSetPoints() Then
+            For i As Integer = 0 To dev.Parameters.Count - 1
+                Dim p As Parameter = CType(dev.Parameters(i), Parameter)
+                If p.Type <> Parameter.ParType.Undefined AndAlso Not p.IsWriteOnly Then dev.Configuration(i) = link.GetWordModbus(p.ModbusAddress)
+            Next
+            For i As Integer = 0 To dev.SetPoints.Count - 1
+                Dim sp As SetPoint = CType(dev.SetPoints(i), SetPoint)
+                If sp.Visible Then dev.Configuration.SetPoints(i) = link.GetWordModbus(sp.ModbusAddress)
+            Next
+            ShowValues()
+            StatusLabel.Text = My.Resources.Messages.Status_colon_SuccessfulRead
+        Else
+            StatusLabel.Text = My.Resources.Messages.Status_colon_InterruptedRead
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes every parameter that isn't read-only, write-only ones included, and every visible
+    ''' setpoint; the first failure interrupts the write.
+    ''' </summary>
+    Private Sub BtnWrite_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnWrite.Click
+        If Not Connect() Then Exit Sub
+        Dim dev As Device = Misc.ActDevice
+        Dim written As Boolean = True
+        For i As Integer = 0 To dev.Parameters.Count - 1
+            Dim p As Parameter = CType(dev.Parameters(i), Parameter)
+            If p.Type <> Parameter.ParType.Undefined AndAlso Not p.IsReadOnly Then written = written AndAlso link.WriteParameter(i, dev.Configuration(i))
+        Next
+        For i As Integer = 0 To dev.SetPoints.Count - 1
+            If CType(dev.SetPoints(i), SetPoint).Visible Then written = written AndAlso link.WriteSetPoint(i, CShort(dev.Configuration.SetPoints(i)))
+        Next
+        If written Then
+            StatusLabel.Text = My.Resources.Messages.Status_colon_SuccessfulWrite
+        Else
+            StatusLabel.Text = My.Resources.Messages.Status_colon_InterruptedWrite
+        End If
+    End Sub
+
+    Private Sub BtnStart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnStart.Click
+        If TimerProcesses.Enabled Then
+            StopReading()
+        ElseIf Connect() Then
+            link.StartContinuousReading()
+            TimerProcesses.Start()
+            BtnStart.Text = My.Resources.Messages.STOP_
+        End If
+    End Sub
+
+    Private Sub StopReading()
+        If Not TimerProcesses.Enabled Then Exit Sub
+        TimerProcesses.Stop()
+        link.StopContinuousReading()
+        BtnStart.Text = My.Resources.Messages.START
+    End Sub
+
+    ''' <summary>
+    ''' Each process's value as continuous reading last read it.
+    ''' </summary>
+    Private Sub TimerProcesses_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerProcesses.Tick
+        Dim dev As Device = Misc.ActDevice
+        For i As Integer = 0 To dev.Processes.Count - 1
+            Dim proc As Process = CType(dev.Processes(i), Process)
+            Dim value As Integer = link.GetWordModbus(proc.ModbusAddress)
+            If TypeOf dev Is DeviceFamily2 Then
+                GridProcesses.Rows(i).Cells(ColProcValue.Index).Value = CType(dev, DeviceFamily2).FormatProcess(proc, value)
+            Else
+                GridProcesses.Rows(i).Cells(ColProcValue.Index).Value = value.ToString()
+            End If
+        Next
+    End Sub
 
     Private Sub MenuSetDevice_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuSetDevice.Click
         Using editor As New FormSetDevice
@@ -222,6 +402,7 @@ Public Class FormMain
     End Sub
 
     Private Sub FormMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        StopReading()
         AskToSave()
     End Sub
 

@@ -411,7 +411,7 @@ Public Class Modbus
             'parameterReadTask as (maxWordPar - minWordPar)\16 + 1 elements
             ReDim Me.parameterReadTask(blockStartParameters.Length - 1)
 
-            ReDim Me.parameterWriteTask(dev.VisibleParameters - 1)
+            ReDim Me.parameterWriteTask(dev.Parameters.Count - 1)
         End If
     End Sub
 
