@@ -16,7 +16,6 @@ Public Class ProtocolSettings
     End Enum
 
     Public ReadOnly COM As Integer
-    Public ReadOnly Format As ProtocolFormat
     Public ReadOnly BaudRate As ProtocolBaudrate
 
     Public Property RcvTimeout_ms As Integer = 100
@@ -25,7 +24,6 @@ Public Class ProtocolSettings
 
     Public Sub New(ByVal com As Integer, ByVal format As ProtocolFormat, ByVal baudRate As ProtocolBaudrate)
         Me.COM = com
-        Me.Format = format
         Me.BaudRate = baudRate
     End Sub
 End Class

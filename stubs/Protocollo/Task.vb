@@ -22,7 +22,6 @@ Public Class Task
     ''' Within one pass over the enabled tasks, higher priorities are carried out first.
     ''' </summary>
     Public ReadOnly Priority As Integer
-    Public ReadOnly Name As String
 
     Friend Enabled As Boolean
     ''' <summary>
@@ -36,6 +35,5 @@ Public Class Task
         Me.StartAddress = startAddress
         Me.Buffer = buffer
         Me.Priority = priority
-        Me.Name = name
     End Sub
 End Class
