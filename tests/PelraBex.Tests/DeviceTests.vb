@@ -34,17 +34,25 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
-    Public Sub EditorSavesDeviceThatLoadsWithParents()
+    Public Sub EditorMakesEditsAndSavesDeviceThatLoadsWithParents()
         File.Delete(Misc.DevicePath & "Edited.dv2")
         Using editor As New FormSetDevice
+            editor.Show()
             editor.BttnNewDevice.PerformClick()
             editor.BttnAdd.PerformClick()
+            ' An edit in the grid, as the user ends it.
+            Dim grid As DataGridView = CType(editor.Controls.Find("DeviceGridView", False)(0), DataGridView)
+            grid.CurrentCell = grid.Rows(0).Cells("ParList")
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = "a;0 to 1 step 0.5"
+            grid.EndEdit()
             editor.ComboDevice.Text = "Edited"
             editor.BttnSave.PerformClick()
         End Using
         Dim dev As Device = Device.LoadDevice("Edited")
         Assert.IsType(Of DeviceFamily2)(dev)
         Assert.Equal(2, dev.Parameters.Count)
+        Assert.Equal("a;0;0.5;1.0", CType(dev.Parameters(0), Parameter).ParList)
         For Each p As Parameter In dev.Parameters
             Assert.Same(dev, p.Parent)
         Next
