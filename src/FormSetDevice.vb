@@ -63,7 +63,7 @@ Public Class FormSetDevice
         ' Columns are rebuilt for each view. DataSource is only reassigned when the list is
         ' non-empty, so an empty list leaves the grid with no columns. That is why the Add
         ' handlers rebuild the grid when a list reaches one item.
-        DeviceGridView.Columns.Clear()
+        DeviceGridView.ClearColumns()
         ' Views are chosen by item text, so these strings must match the ComboData items exactly.
         If ComboData.SelectedItem.ToString.Equals("Parameters") Then
             If thisDev.Parameters.Count > 0 Then
@@ -914,14 +914,15 @@ Public Class FormSetDevice
 
     ''' <summary>
     ''' Actions are dispatched on the column Name set in UpDateDeviceGrid. The row index is used
-    ''' directly as the index into the bound list, so grid rows must follow list order.
+    ''' directly as the index into the bound list, so grid rows must follow list order. Mono's
+    ''' grid raises CellClick on a right button's press too: that one is left to MouseClickGrid.
     ''' </summary>
     Private Sub ClickGrid(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         Dim dialogoChk As FormCheck
         Dim ind As Integer
 
         If e.ColumnIndex >= 0 AndAlso e.RowIndex >= 0 Then
-            If DeviceGridView.Columns(e.ColumnIndex).Name = "Bitmap" Then ' open dialog
+            If DeviceGridView.Columns(e.ColumnIndex).Name = "Bitmap" AndAlso Control.MouseButtons <> Windows.Forms.MouseButtons.Right Then ' open dialog
                 ind = e.RowIndex
                 ' Clearing FileName stops the previous pick from being prefilled.
                 OpenBitmap.Filter = "Bitmaps (*.bmp)|*.bmp"

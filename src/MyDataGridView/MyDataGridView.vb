@@ -17,6 +17,27 @@ Namespace MyDataGridView
             End Set
         End Property
 
+        ''' <summary>
+        ''' Mono's DataGridView picks the new cell before it ends the edit, whose CellEndEdit
+        ''' handlers may refresh the bound rows; the edit is ended first, so the move reaches a
+        ''' cell of the refreshed rows.
+        ''' </summary>
+        Protected Overrides Function SetCurrentCellAddressCore(ByVal columnIndex As Integer, ByVal rowIndex As Integer, ByVal setAnchorCellAddress As Boolean, ByVal validateCurrentCell As Boolean, ByVal throughMouseClick As Boolean) As Boolean
+            If IsCurrentCellInEditMode AndAlso Not EndEdit() Then Return False
+            Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+        End Function
+
+        ''' <summary>
+        ''' Mono's DataGridView keeps its horizontal scroll when the columns are cleared, and then
+        ''' paints from that column on, past the end of fewer new ones; it is scrolled back to the
+        ''' first column while the old ones are there.
+        ''' </summary>
+        Public Sub ClearColumns()
+            HorizontalScrollBar.Value = 0
+            OnResize(EventArgs.Empty)
+            Columns.Clear()
+        End Sub
+
         Protected Overrides Sub OnRowPostPaint(ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs)
 
             'Copio numero di riga ed eseguo un padding con 0 in modo da farlo risultare lungo quanto il numero di righe

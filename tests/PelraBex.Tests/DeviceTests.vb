@@ -40,12 +40,20 @@ Public Class DeviceTests
             editor.Show()
             editor.BttnNewDevice.PerformClick()
             editor.BttnAdd.PerformClick()
-            ' An edit in the grid, as the user ends it.
+            ' An edit in the grid, ended with Enter as the user ends it: the grid moves down.
             Dim grid As DataGridView = CType(editor.Controls.Find("DeviceGridView", False)(0), DataGridView)
             grid.CurrentCell = grid.Rows(0).Cells("ParList")
             grid.BeginEdit(True)
             grid.EditingControl.Text = "a;0 to 1 step 0.5"
-            grid.EndEdit()
+            grid.EditingControl.PreProcessMessage(Message.Create(grid.EditingControl.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero))
+            Assert.Equal("a;0;0.5;1.0", grid.Rows(0).Cells("ParList").Value)
+            Assert.Equal(New Point(grid.Columns("ParList").Index, 1), grid.CurrentCellAddress)
+            ' Scrolled to the last column, then a view with fewer columns is shown and painted.
+            grid.CurrentCell = grid.Rows(1).Cells(grid.Columns.Count - 1)
+            editor.ComboData.SelectedItem = "IdWords"
+            editor.BttnAdd.PerformClick()
+            grid.DrawToBitmap(New Bitmap(grid.Width, grid.Height), grid.ClientRectangle)
+            Assert.Equal(1, grid.Rows.Count)
             editor.ComboDevice.Text = "Edited"
             editor.BttnSave.PerformClick()
         End Using
