@@ -227,7 +227,13 @@ Public Class Modbus
             Return modbusArray(mbWord - firstWordMB)(0)
         Else
             b1 = BitConverter.GetBytes(modbusArray(Math.Abs(mbWord) - firstWordMB)(0))
-            b2 = BitConverter.GetBytes(modbusArray(Math.Abs(mbWord) + 1 - firstWordMB)(0))
+            ' A process's own task reads both words into its two-element slot; a parameter's
+            ' lower word is spread into the next slot.
+            If modbusArray(Math.Abs(mbWord) - firstWordMB).Length = 2 Then
+                b2 = BitConverter.GetBytes(modbusArray(Math.Abs(mbWord) - firstWordMB)(1))
+            Else
+                b2 = BitConverter.GetBytes(modbusArray(Math.Abs(mbWord) + 1 - firstWordMB)(0))
+            End If
 
             bAll(0) = b2(0)
             bAll(1) = b2(1)

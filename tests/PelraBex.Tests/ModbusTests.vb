@@ -9,13 +9,13 @@ Public Class ModbusTests
         Directory.CreateDirectory(Misc.DevicePath)
         Dim file As String = Misc.DevicePath & name & ".txt"
         IO.File.WriteAllText(file, String.Join(vbLf, "COM 5", "BaudRate 38400", "SlaveID 7", "1 101",
-            "1000 253", "1001 -4", "2001 11", "2002 22", "2003 1", "2004 2", "3001 400", "3002 -50"))
+            "1000 253", "1001 -4", "2001 11", "2002 22", "2003 1", "2004 2", "3001 400", "3002 -50", "4006 1", "4007 2"))
         Environment.SetEnvironmentVariable("PELRABEX_CONTROLLER", file)
     End Sub
 
     ''' <summary>
     ''' Parameters at 2001, 2002 and the 32-bit pair 2003-2004 (after an Undefined one where asked),
-    ''' setpoints at 3001 and 3002, processes at 1000 and 1001, the ID word 101 at 1.
+    ''' setpoints at 3001 and 3002, processes at 1000, 1001 and the 32-bit pair 4006-4007, the ID word 101 at 1.
     ''' </summary>
     Private Shared Function Connected(Optional ByVal undefinedFirst As Boolean = False) As Modbus
         Dim dev As New DeviceFamily2
@@ -30,7 +30,7 @@ Public Class ModbusTests
             sp.ModbusAddress = address
             dev.SetPoints.Add(sp)
         Next
-        For Each address As Integer In {1000, 1001}
+        For Each address As Integer In {1000, 1001, -4006}
             Dim proc As New Process(dev)
             proc.ModbusAddress = address
             dev.Processes.Add(proc)
@@ -94,10 +94,13 @@ Public Class ModbusTests
         link.StartContinuousReading()
         Try
             Dim until As Date = Date.Now.AddSeconds(5)
-            While link.GetWordModbus(1001) = 0 AndAlso Date.Now < until
+            ' The 32-bit process shows the pair its own task read, with no read of parameters before.
+            Dim values() As Integer = {}
+            Do
                 Threading.Thread.Sleep(20)
-            End While
-            Assert.Equal({253, -4}, {link.GetWordModbus(1000), link.GetWordModbus(1001)})
+                values = {link.GetWordModbus(1000), link.GetWordModbus(1001), link.GetWordModbus(-4006)}
+            Loop While Array.IndexOf(values, 0) >= 0 AndAlso Date.Now < until
+            Assert.Equal({253, -4, 65538}, values)
             ' A write goes through while the processes are read.
             Assert.True(link.WriteSetPoint(0, 9S))
         Finally
