@@ -5,8 +5,11 @@ Public NotInheritable Class SplashScreen
         ' Set the dialog text based on the application info from the project file.
         Me.MainLayoutPanel.BackgroundImageLayout = ImageLayout.Center
         Me.MainLayoutPanel.BackgroundImage = My.Resources.banner_omega
-        ' Settings are read from disk while the splash loads, before the timer closes it.
+        ' Settings are read from disk while the splash loads. The timer waits for them, so a box
+        ' that a damaged file brings up stays open however long it takes to answer.
+        TimerSplash.Stop()
         Settings.LoadSettings()
+        TimerSplash.Start()
 
         ' An empty title falls back to the assembly name without extension.
         If My.Application.Info.Title <> "" Then
@@ -19,8 +22,8 @@ Public NotInheritable Class SplashScreen
     End Sub
 
     ''' <summary>
-    ''' The designer enables this timer at 2000 ms, so the splash closes after about two seconds and
-    ''' returns OK.
+    ''' The designer sets this timer to 2000 ms, and Load starts it again once the settings are
+    ''' read, so the splash closes about two seconds after that and returns OK.
     ''' </summary>
     Private Sub TimerSplash_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerSplash.Tick
         Me.DialogResult = Windows.Forms.DialogResult.OK
