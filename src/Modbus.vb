@@ -226,11 +226,12 @@ Public Class Modbus
         If mbWord >= 0 Then
             Return modbusArray(mbWord - firstWordMB)(0)
         Else
-            b1 = BitConverter.GetBytes(modbusArray(Math.Abs(mbWord) - firstWordMB)(0))
+            Dim slot() As Int16 = modbusArray(Math.Abs(mbWord) - firstWordMB)
+            b1 = BitConverter.GetBytes(slot(0))
             ' A process's own task reads both words into its two-element slot; a parameter's
             ' lower word is spread into the next slot.
-            If modbusArray(Math.Abs(mbWord) - firstWordMB).Length = 2 Then
-                b2 = BitConverter.GetBytes(modbusArray(Math.Abs(mbWord) - firstWordMB)(1))
+            If slot.Length = 2 Then
+                b2 = BitConverter.GetBytes(slot(1))
             Else
                 b2 = BitConverter.GetBytes(modbusArray(Math.Abs(mbWord) + 1 - firstWordMB)(0))
             End If
