@@ -305,7 +305,7 @@ Public Class Modbus
         ' paramInd follows dev.Parameters order; entries for Undefined parameters stay Nothing.
         Dim i As Integer = Math.Abs(parameterWriteTask(paramInd).StartAddress) - firstWordMB
 
-        If parameterWriteTask(paramInd).StartAddress >= 0 Then
+        If parameterWriteTask(paramInd).Type = Task.TaskType.WriteSingleRegister Then
             ' The local image is updated before the write, whether or not the device accepts it.
             ' The value must fit in Int16, otherwise the checked conversion throws
             ' OverflowException before any bus traffic.
@@ -405,12 +405,10 @@ Public Class Modbus
                 If p.Type <> Parameter.ParType.Undefined Then
                     If Math.Abs(p.ModbusAddress) < minWordPar Then minWordPar = Math.Abs(p.ModbusAddress)
                     If Math.Abs(p.ModbusAddress) > maxWordPar Then maxWordPar = Math.Abs(p.ModbusAddress)
+                    ' A negative address needs the following word inside the range.
+                    If p.ModbusAddress < 0 AndAlso 1 - p.ModbusAddress > maxWordPar Then maxWordPar = 1 - p.ModbusAddress 'il vettore arriva all'indirizzo successivo
                 End If
             Next
-
-            ' p is the last parameter of the loop, so only its sign is checked. A negative address
-            ' needs the following word inside the range.
-            If p.ModbusAddress < 0 Then maxWordPar += 1 'il vettore arriva all'indirizzo successivo 
 
             'number of tasks for reading parameters at the beginning
             ReDim Me.blockStartParameters((maxWordPar - minWordPar) \ 16) '0 , 16 e 16-31 => 2 
@@ -573,7 +571,8 @@ Public Class Modbus
                         parameterWriteTask(i) = New Task(mySlaveID, Task.TaskType.WriteSingleRegister, param.ModbusAddress,
                                                          parWriteArr, 10, "Write_parameter_" + Math.Abs(param.ModbusAddress).ToString)
                     Else
-                        parameterWriteTask(i) = New Task(mySlaveID, Task.TaskType.WriteSingleRegister, param.ModbusAddress,
+                        ' A 32-bit value writes its two words from Abs(address) on.
+                        parameterWriteTask(i) = New Task(mySlaveID, Task.TaskType.WriteMultipleRegisters, Math.Abs(param.ModbusAddress),
                                                          parWriteLArr, 10, "Write_parameter_" + Math.Abs(param.ModbusAddress).ToString)
                     End If
                     myProtocol.AddTask(parameterWriteTask(i))

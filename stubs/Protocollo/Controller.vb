@@ -48,14 +48,17 @@ Friend Class Controller
     End Function
 
     ''' <summary>
-    ''' A write stores the task's words from Abs(StartAddress) on; a read copies the registers
-    ''' from there into the task's buffer.
+    ''' A write stores the task's words from StartAddress on, one for a single register; a read
+    ''' copies the registers from there into the task's buffer.
     ''' </summary>
     Public Sub Transact(ByVal t As Task)
-        Dim address As Integer = Math.Abs(t.StartAddress)
+        Dim address As Integer = t.StartAddress
         SyncLock registers
             For i As Integer = 0 To t.Buffer.Length - 1
                 If t.Type = Task.TaskType.WriteSingleRegister Then
+                    registers(address) = t.Buffer(0)
+                    Exit For
+                ElseIf t.Type = Task.TaskType.WriteMultipleRegisters Then
                     registers(address + i) = t.Buffer(i)
                 Else
                     Dim value As Int16 = 0

@@ -5,17 +5,19 @@ Public Class Task
     Public Enum TaskType
         ReadHoldingRegisters
         WriteSingleRegister
+        WriteMultipleRegisters
         ReadBit
     End Enum
 
     Public Property ID As Byte
     ''' <summary>
-    ''' A negative address is the 32-bit pair at Abs(address) and Abs(address)+1.
+    ''' The first register the task reads or writes.
     ''' </summary>
     Public Property StartAddress As Integer
     Public ReadOnly Type As TaskType
     ''' <summary>
-    ''' The very array given to the constructor: a read fills it, a write sends its words.
+    ''' The very array given to the constructor: a read fills it, a single-register write sends
+    ''' its first word, a multiple-registers write all of them.
     ''' </summary>
     Public ReadOnly Buffer() As Int16
     ''' <summary>

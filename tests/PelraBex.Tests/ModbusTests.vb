@@ -9,18 +9,19 @@ Public Class ModbusTests
         Directory.CreateDirectory(Misc.DevicePath)
         Dim file As String = Misc.DevicePath & name & ".txt"
         IO.File.WriteAllText(file, String.Join(vbLf, "COM 5", "BaudRate 38400", "SlaveID 7", "1 101",
-            "1000 253", "1001 -4", "2001 11", "2002 22", "2003 1", "2004 2", "3001 400", "3002 -50", "4006 1", "4007 2"))
+            "1000 253", "1001 -4", "2001 11", "2002 22", "2003 1", "2004 2", "3001 400", "3002 -50", "4006 1", "4007 2", "2016 1", "2017 2"))
         Environment.SetEnvironmentVariable("PELRABEX_CONTROLLER", file)
     End Sub
 
     ''' <summary>
     ''' Parameters at 2001, 2002 and the 32-bit pair 2003-2004 (after an Undefined one where asked),
-    ''' setpoints at 3001 and 3002, processes at 1000, 1001 and the 32-bit pair 4006-4007, the ID word 101 at 1.
+    ''' or at the addresses given, setpoints at 3001 and 3002, processes at 1000, 1001 and the
+    ''' 32-bit pair 4006-4007, the ID word 101 at 1.
     ''' </summary>
-    Private Shared Function Connected(Optional ByVal undefinedFirst As Boolean = False) As Modbus
+    Private Shared Function Connected(Optional ByVal undefinedFirst As Boolean = False, Optional ByVal addresses() As Integer = Nothing) As Modbus
         Dim dev As New DeviceFamily2
         If undefinedFirst Then dev.Parameters.Add(New Parameter(dev))
-        For Each address As Integer In {2001, 2002, -2003}
+        For Each address As Integer In If(addresses, {2001, 2002, -2003})
             Dim p As New Parameter(dev, "P" & address, Parameter.ParType.No_Decs, 0, 100000)
             p.ModbusAddress = address
             dev.Parameters.Add(p)
@@ -67,6 +68,10 @@ Public Class ModbusTests
         Assert.True(link.ReadSetPoints())
         Assert.Equal({11, 22, 65538}, {link.GetWordModbus(2001), link.GetWordModbus(2002), link.GetWordModbus(-2003)})
         Assert.Equal({400, -50}, {link.GetWordModbus(3001), link.GetWordModbus(3002)})
+        ' A 32-bit parameter with the highest address, listed first, is read whole.
+        Dim wide As Modbus = Connected(addresses:={-2016, 2001})
+        Assert.True(wide.ReadParameters())
+        Assert.Equal({65538, 11}, {wide.GetWordModbus(-2016), wide.GetWordModbus(2001)})
         link.SlaveID = 8
         Assert.False(link.ReadParameters())
     End Sub
