@@ -628,7 +628,7 @@ Public Class FormSetDevice
             Dim cm As CurrencyManager = DirectCast(DeviceGridView.BindingContext(DirectCast(thisDev, DeviceFamily2).Sensor), CurrencyManager)
             cm.Refresh()
         Else
-            Dim cm As CurrencyManager = DirectCast(DeviceGridView.BindingContext(thisDev.Parameters), CurrencyManager)
+            Dim cm As CurrencyManager = DirectCast(DeviceGridView.BindingContext(DeviceGridView.DataSource), CurrencyManager)
             cm.Refresh()
         End If
 
@@ -681,6 +681,7 @@ Public Class FormSetDevice
 
     Private Sub BttnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnAdd.Click
 
+        If thisDev Is Nothing Then Exit Sub
         If ComboData.SelectedItem.ToString.Equals("Parameters") Then
             thisDev.Parameters.Add(New Parameter(thisDev))
             ' UpDateDeviceGrid binds only non-empty lists. When the list has just gone from empty
@@ -726,9 +727,10 @@ Public Class FormSetDevice
 
     Private Sub BttnInsert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnInsert.Click
 
+        ' The new item goes at the current row's position, above that row; with no device or no
+        ' current row (an empty list) nothing is inserted.
+        If thisDev Is Nothing OrElse DeviceGridView.CurrentRow Is Nothing Then Exit Sub
         If ComboData.SelectedItem.ToString.Equals("Parameters") Then
-            ' The new item goes at the current row's position, above that row. A current row must
-            ' exist, so the list cannot be empty.
             thisDev.Parameters.Insert(DeviceGridView.CurrentRow.Index, New Parameter(thisDev))
             Dim cm As CurrencyManager = DirectCast(DeviceGridView.BindingContext(thisDev.Parameters), CurrencyManager)
             cm.Refresh()
@@ -760,8 +762,10 @@ Public Class FormSetDevice
 
     Private Sub BttnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BttnDelete.Click
 
+        ' This removes the list item at the current row; with no device or no current row nothing
+        ' is removed.
+        If thisDev Is Nothing OrElse DeviceGridView.CurrentRow Is Nothing Then Exit Sub
         If ComboData.SelectedItem.ToString.Equals("Parameters") Then
-            ' This removes the list item at the current row, which must exist.
             thisDev.Parameters.RemoveAt(DeviceGridView.CurrentRow.Index)
             Dim cm As CurrencyManager = DirectCast(DeviceGridView.BindingContext(thisDev.Parameters), CurrencyManager)
             cm.Refresh()
@@ -808,15 +812,17 @@ Public Class FormSetDevice
                     DirectCast(thisDev, DeviceFamily1).TempSensor(i) = ChckLstTempPar.CheckedIndices.Contains(i)
                 Next
                 ' Family1 devices are also written with the .dv2 extension. If the file exists the
-                ' user is asked first, and answering No leaves it untouched.
+                ' user is asked first, and answering No leaves it and the .dv1 file untouched.
                 If IO.File.Exists(Misc.DevicePath & ComboDevice.Text & ".dv2") Then
                     If MsgBox(ComboDevice.Text & " " & My.Resources.Messages.alreadyExists_Overwrite_question, vbYesNo, My.Resources.Messages.Warning) = vbYes Then
                         DirectCast(thisDev, DeviceFamily1).SaveDevice(ComboDevice.Text & ".dv2")
+                    Else
+                        Exit Sub
                     End If
                 Else
                     DirectCast(thisDev, DeviceFamily1).SaveDevice(ComboDevice.Text & ".dv2")
                 End If
-                ' A .dv1 file with the same name is deleted here.
+                ' Once the .dv2 file is written, a .dv1 file with the same name is deleted.
                 If IO.File.Exists(Misc.DevicePath & ComboDevice.Text & ".dv1") Then
                     IO.File.Delete(Misc.DevicePath & ComboDevice.Text & ".dv1")
                 End If
@@ -1011,6 +1017,7 @@ Public Class FormSetDevice
                                 Param.TypeListArr(i) = CType(System.Array.IndexOf(typeList, CStr(dialogoChk.Combo(i).SelectedItem)), Parameter.ParType)
                             Next
                         End If
+                        dialogoChk.Dispose()
                     Else
                         CreateFormChek_SensorIndex(e.RowIndex, dialogoChk)
                         If dialogoChk.ShowDialog = DialogResult.OK Then
