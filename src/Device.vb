@@ -186,8 +186,8 @@
     '----------------------------------------------------------------------------------
     Public Property Ref_Sensor_Name() As String
         Get
-            ' Expects the parent to be a DeviceFamily2.
-            Dim paramFamily2 As DeviceFamily2 = CType(m_Parent, DeviceFamily2)
+            ' Expects the parent to be a DeviceFamily2 unless Ref_Sensor is 0.
+            Dim paramFamily2 As DeviceFamily2 = TryCast(m_Parent, DeviceFamily2)
 
             ' Ref_Sensor is one-based and 0 means no sensor. A number past the end of the Sensor
             ' list comes back as its text, e.g. 7 with three sensors gives "7".
@@ -348,7 +348,9 @@
                 bmpFile = New IO.FileInfo(value)
                 If (bmpFile.Extension = ".bmp") Then
                     ' Scaled to 65 by 22 pixels; white becomes transparent.
-                    m_Bitmap = New Bitmap(CType(New Bitmap(value), Image), bitmapWidth, bitmapHeight)
+                    Using original As New Bitmap(value)
+                        m_Bitmap = New Bitmap(CType(original, Image), bitmapWidth, bitmapHeight)
+                    End Using
                     m_Bitmap.MakeTransparent(Color.White)
                 End If
             Else
@@ -435,7 +437,7 @@
         ' Matches "min to max step stp" anywhere in the text, ignoring case, with dot or comma
         ' decimals. No match returns an empty array, which the ParList setter treats as a plain
         ' entry.
-        Dim m_Regex As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.,]\d+){0,1}( to ){1}\d+([.,]\d+){0,1}( step ){1}\d+([.,]\d+){0,1}", Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim m_Regex As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.,]\d+){0,1}( to ){1}[-]{0,1}\d+([.,]\d+){0,1}( step ){1}\d+([.,]\d+){0,1}", Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim numStr As String = ""
         Dim decStr As String = ""
 
@@ -455,12 +457,11 @@
 
             If (colmatch.Count >= 2) Then
                 ' Leggiamo il numero di decimali
-                decStr = colmatch(2).Value
-                If (InStr(decStr, ".") = 0) Then
-                    numDecimali = 0
-                Else
-                    numDecimali = decStr.Length - InStr(decStr, ".")
-                End If
+                ' The start's or the step's, whichever has more: "0.5 to 2.5 step 1" gives 0.5,
+                ' 1.5, 2.5.
+                For Each decStr In {colmatch(0).Value, colmatch(2).Value}
+                    If (InStr(decStr, ".") > 0) Then numDecimali = Math.Max(numDecimali, decStr.Length - InStr(decStr, "."))
+                Next
 
                 '   Prende il valore di min max step
                 '   Prende i valori trovati e li trasforma in DOUBLE
@@ -473,7 +474,7 @@
                 ReDim tmpArr(System.Math.Abs(CInt((minmaxstep(1) - minmaxstep(0)) / minmaxstep(2))))
                 tmpArr(0) = CStr(minmaxstep(0)).Replace(",", ".")
                 ' A descending range walks down: "10 to 0 step 2" gives 10, 8, 6, 4, 2, 0.
-                If (CInt(minmaxstep(0)) > CInt(minmaxstep(1))) Then minmaxstep(2) = -minmaxstep(2)
+                If (minmaxstep(0) > minmaxstep(1)) Then minmaxstep(2) = -minmaxstep(2)
                 For ind As Integer = 1 To (tmpArr.Length - 1)
                     ' Each value is parsed back from the previous formatted text, so rounding to
                     ' the step's decimals keeps floating-point drift from piling up over long
@@ -535,7 +536,7 @@ End Class
     '----------------------------------------------------------------------------------
     Public Property Ref_Sensor_Name() As String
         Get
-            Dim paramFamily2 As DeviceFamily2 = CType(m_Parent, DeviceFamily2)
+            Dim paramFamily2 As DeviceFamily2 = TryCast(m_Parent, DeviceFamily2)
 
             ' Same one-based sensor rule as Parameter.Ref_Sensor_Name: 0 gives "", an index past
             ' the list gives its number as text.
@@ -639,10 +640,10 @@ End Class
                 Return m_Index
             End Get
             Set(ByVal value As Integer)
-                ' Only 1 up to Parameters.Count - 1 is accepted; other values are ignored and keep
+                ' Only 1 up to Parameters.Count is accepted; other values are ignored and keep
                 ' the old index. An accepted value reallocates the flags without Preserve, so all
                 ' reset to False, sized to the new parameter's list.
-                If ((value > 0) AndAlso (value < m_Parent.Parameters.Count)) Then
+                If ((value > 0) AndAlso (value <= m_Parent.Parameters.Count)) Then
                     m_Index = value
                     '-------------------------------------------------------
                     ' Inizializziamo la lista dei sensori
@@ -709,7 +710,7 @@ End Class
         ''' <remarks></remarks>
         Public ReadOnly Property Name() As String
             Get
-                If ((Index > 0) AndAlso (Index < m_Parent.Parameters.Count)) Then
+                If ((Index > 0) AndAlso (Index <= m_Parent.Parameters.Count)) Then
                     Return CType(m_Parent.Parameters.Item(m_Index - 1), Parameter).Name
                 Else
                     Return ""

@@ -27,10 +27,10 @@ Imports System.Runtime.Serialization.Formatters.Binary
             Return m_DP_Par
         End Get
         Set(ByVal value As Integer)
-            If value < 0 Then
-                m_DP_Par = 0
-            ElseIf value > VisibleParameters - 1 Then
-                m_DP_Par = VisibleParameters - 1
+            If value < 1 Then
+                m_DP_Par = 1
+            ElseIf value > VisibleParameters Then
+                m_DP_Par = VisibleParameters
             Else
                 m_DP_Par = value
             End If
@@ -61,12 +61,16 @@ Imports System.Runtime.Serialization.Formatters.Binary
     Public Sub SaveDevice(ByVal resFileName As String)
         Dim newND1 = New DeviceFamily2
         Dim newSen As Sensor
+        ' Text lists are trimmed to Min..Max for the file; this device's own lists are put back
+        ' after saving.
+        Dim fullLists As New Hashtable
         newND1.Parameters = Me.Parameters
         For k As Integer = 0 To Me.Parameters.Count - 1
             Dim p As Parameter = CType(Me.Parameters(k), Parameter)
             Dim strPar As String = ""
             If (p.Type = Parameter.ParType.Text) Then
                 If (p.Min > 0) Then
+                    fullLists(p) = p.ParList
                     Dim minText As Integer = p.Min
                     Dim maxText As Integer = p.Max
                     Dim tempStr As String() = p.ParList.Split({";"c})
@@ -75,8 +79,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
                     Next
                     strPar = strPar.Remove(strPar.Length - 1, 1)
                     p.ParList = strPar
-                    p.Min = minText
                     p.Max = maxText
+                    p.Min = minText
                 End If
             End If
         Next
@@ -98,14 +102,21 @@ Imports System.Runtime.Serialization.Formatters.Binary
         End If
         newND1.Sensor.Add(newSen)
         newND1.SaveDevice(resFileName)
+        For Each p As Parameter In fullLists.Keys
+            Dim minText As Integer = p.Min, maxText As Integer = p.Max
+            p.ParList = CStr(fullLists(p))
+            p.Max = maxText
+            p.Min = minText
+        Next
     End Sub
 
     Public Shared Function LoadDeviceFamily(ByVal filePath As String) As DeviceFamily1
         Dim famDev As New DeviceFamily1
-        Dim fs As New FileStream(filePath, FileMode.Open)
-        Dim formatter As New BinaryFormatter
-        famDev = CType(formatter.Deserialize(fs), DeviceFamily1)
-        fs.Close()
+        Using fs As New FileStream(filePath, FileMode.Open)
+            Dim formatter As New BinaryFormatter
+            formatter.Binder = New DeviceBinder
+            famDev = CType(formatter.Deserialize(fs), DeviceFamily1)
+        End Using
 
         Return famDev
     End Function
@@ -113,10 +124,11 @@ Imports System.Runtime.Serialization.Formatters.Binary
     Public Shared Function LoadDeviceFamily(ByVal conf As Configuration) As DeviceFamily1
         Dim aFileName As String = Misc.DevicePath & conf.DeviceName & ".dv1"
         Dim famDev As New DeviceFamily1
-        Dim fs As New FileStream(aFileName, FileMode.Open)
-        Dim formatter As New BinaryFormatter
-        famDev = CType(formatter.Deserialize(fs), DeviceFamily1)
-        fs.Close()
+        Using fs As New FileStream(aFileName, FileMode.Open)
+            Dim formatter As New BinaryFormatter
+            formatter.Binder = New DeviceBinder
+            famDev = CType(formatter.Deserialize(fs), DeviceFamily1)
+        End Using
 
         Return famDev
     End Function
@@ -171,7 +183,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                     End Select
                 End If
             Case Parameter.ParType.Text
-                Return Array.IndexOf(param.ParListArr, input)
+                Return Validate_Text(param, input)
             Case Parameter.ParType.Time
                 Return Validate_Time(param, input)
             Case Else
@@ -212,9 +224,9 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
         Dim value As Integer
         If Matches.Success Then
-            If CInt(Matches.Value) < minL Then
+            If CDbl(Matches.Value) < minL Then
                 value = minL
-            ElseIf CInt(Matches.Value) > maxL Then
+            ElseIf CDbl(Matches.Value) > maxL Then
                 value = maxL
             Else
                 value = CInt(Matches.Value)
@@ -241,10 +253,10 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
 
         If Matches.Success Then
-            If CInt(Matches.Value) < param.Min Then
+            If CDbl(Matches.Value) < param.Min Then
                 Return param.Min
             Else
-                If CInt(Matches.Value) > param.Max Then
+                If CDbl(Matches.Value) > param.Max Then
                     Return param.Max
                 Else
                     Return CInt(Matches.Value)

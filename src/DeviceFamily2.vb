@@ -36,8 +36,11 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Dim d As DeviceFamily2
         d = New DeviceFamily2()
         fs = New System.IO.FileStream(filePath, System.IO.FileMode.Open)
-        bin = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-        d = CType(bin.Deserialize(fs), DeviceFamily2)
+        Using fs
+            bin = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            bin.Binder = New DeviceBinder
+            d = CType(bin.Deserialize(fs), DeviceFamily2)
+        End Using
         For i = 0 To d.Sensor.Count - 1
             CType(d.Sensor(i), Sensor).Parent = d
         Next
@@ -51,7 +54,6 @@ Imports System.Runtime.Serialization.Formatters.Binary
         For i = 0 To d.Processes.Count - 1
             CType(d.Processes(i), Process).Parent = d
         Next
-        fs.Close()
         Return d
     End Function
     'Carica un Device esistente da name della configurazione
@@ -63,8 +65,11 @@ Imports System.Runtime.Serialization.Formatters.Binary
         filePath = Misc.DevicePath + conf.DeviceName + ".dv2"
         d = New DeviceFamily2()
         fs = New System.IO.FileStream(filePath, System.IO.FileMode.Open)
-        bin = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-        d = CType(bin.Deserialize(fs), DeviceFamily2)
+        Using fs
+            bin = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+            bin.Binder = New DeviceBinder
+            d = CType(bin.Deserialize(fs), DeviceFamily2)
+        End Using
         For i = 0 To d.Sensor.Count - 1
             CType(d.Sensor(i), Sensor).Parent = d
         Next
@@ -78,7 +83,6 @@ Imports System.Runtime.Serialization.Formatters.Binary
         For i = 0 To d.Processes.Count - 1
             CType(d.Processes(i), Process).Parent = d
         Next
-        fs.Close()
         Return d
     End Function
 
@@ -180,6 +184,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                     Return Validate_No_Decs(param, input, defaultValue)
                 End If
             Case Parameter.ParType.Menu
+                If Array.IndexOf(param.ParListArr, input) < 0 Then Return defaultValue
                 Return (Array.IndexOf(param.ParListArr, input)) + param.Min
             Case Parameter.ParType.Time
                 Return Validate_Time(param, input, defaultValue)
@@ -222,9 +227,9 @@ Imports System.Runtime.Serialization.Formatters.Binary
             e = sens.Max
         End If
         If m.Success Then
-            If CInt(m.Value) < s Then
+            If CDbl(m.Value) < s Then
                 newSetPoint = s
-            ElseIf CInt(m.Value) > e Then
+            ElseIf CDbl(m.Value) > e Then
                 newSetPoint = e
             Else
                 newSetPoint = CInt(m.Value)
@@ -249,9 +254,9 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Dim rgx As New System.Text.RegularExpressions.Regex("\A([-]{0,1}\d+)\z")
         Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         If m.Success Then
-            If CInt(m.Value) < param.Min Then
+            If CDbl(m.Value) < param.Min Then
                 newSetPoint = param.Min
-            ElseIf CInt(m.Value) > param.Max Then
+            ElseIf CDbl(m.Value) > param.Max Then
                 newSetPoint = param.Max
             Else
                 newSetPoint = CInt(m.Value)
@@ -831,6 +836,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
         If (sp.Ref_Sensor > 0 AndAlso Sensor.Count > 0) Then
             sp1 = sp.Ref_Sensor - 1
             s1 = CType(Sensor(sp1), Sensor)
+        ElseIf (Sensor.Count > 0) Then
+            s1 = CType(Sensor(0), Sensor)
         Else
             Return defaultValue
         End If

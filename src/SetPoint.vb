@@ -142,7 +142,7 @@ Public Class SetPoint
 
     Public Property Ref_Sensor_Name() As String
         Get
-            Dim m_Parent2Family = CType(Me.m_Parent, DeviceFamily2)
+            Dim m_Parent2Family = TryCast(Me.m_Parent, DeviceFamily2)
             ' Ref_Sensor is 1-based and 0 means no sensor, which returns "" without touching the
             ' parent.
             If m_Ref_Sensor = 0 Then Return ""

@@ -178,9 +178,9 @@ Public Class Settings
             ' With no file, the current instance and its defaults are kept.
             If (File.Exists(strIniPathName)) Then
                 Dim x As New XmlSerializer(GetType(Settings))
-                Dim s As New FileStream(strIniPathName, FileMode.Open)
-                m_Instance = CType(x.Deserialize(s), Settings)
-                s.Close()
+                Using s As New FileStream(strIniPathName, FileMode.Open)
+                    m_Instance = CType(x.Deserialize(s), Settings)
+                End Using
             End If
 
         Catch ex As Exception

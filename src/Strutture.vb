@@ -110,19 +110,38 @@ Public Class Configuration
     End Sub
 
     Public Sub Save(ByVal filePath As String)
-        Dim sw As New StreamWriter(filePath)
-        ' Each line is a key, a tab and a value, e.g. "P_0", tab, "5".
-        sw.WriteLine("Device =" + Chr(9) + m_DeviceName)
-        For k As Int32 = 0 To m_Parameters.Length - 1
-            sw.WriteLine("P_" + k.ToString + ChrW(9) + m_Parameters(k).ToString)
-        Next k
-        For k As Int32 = 0 To m_SetPoints.Length - 1
-            sw.WriteLine("SP_" + k.ToString + ChrW(9) + m_SetPoints(k).ToString)
-        Next k
-        sw.Close()
+        Using sw As New StreamWriter(filePath)
+            ' Each line is a key, a tab and a value, e.g. "P_0", tab, "5".
+            sw.WriteLine("Device =" + Chr(9) + m_DeviceName)
+            For k As Int32 = 0 To m_Parameters.Length - 1
+                sw.WriteLine("P_" + k.ToString + ChrW(9) + m_Parameters(k).ToString)
+            Next k
+            For k As Int32 = 0 To m_SetPoints.Length - 1
+                sw.WriteLine("SP_" + k.ToString + ChrW(9) + m_SetPoints(k).ToString)
+            Next k
+        End Using
         ' Cleared only after the writer closes, so a failing write leaves Modified as it was.
         m_Modified = False
     End Sub
+End Class
+
+''' <summary>
+''' Lets a device file name only the types a device is made of, so that reading a tampered file
+''' builds no other object.
+''' </summary>
+Friend Class DeviceBinder
+    Inherits Runtime.Serialization.SerializationBinder
+
+    Private Shared ReadOnly deviceTypes() As Type = {GetType(DeviceFamily1), GetType(DeviceFamily2), GetType(Parameter),
+        GetType(Parameter.ParType), GetType(SetPoint), GetType(Sensor), GetType(Process), GetType(Tooltip), GetType(IdWord),
+        GetType(ArrayList), GetType(Bitmap), GetType(Color)}
+
+    Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+        For Each t As Type In deviceTypes
+            If t.FullName = typeName Then Return t
+        Next
+        Throw New Runtime.Serialization.SerializationException(typeName)
+    End Function
 End Class
 
 <Serializable()> _

@@ -19,7 +19,7 @@ Public Class Tooltip
             Dim index As Integer = Array.IndexOf(m_Languages, cultureName.Substring(0, 2))
             If (index >= 0) AndAlso (index < m_Languages.Length) Then
                 ' A language with no text also falls back to the English entry.
-                If m_StringList(index).Equals("") Then
+                If String.IsNullOrEmpty(m_StringList(index)) Then
                     Return m_StringList(0)
                 Else
                     Return m_StringList(index)

@@ -29,6 +29,9 @@ Public Class DeviceTests
         Assert.Equal(3, p.Max)
         p.ParList = "10 to 0 step 2;b;;c"
         Assert.Equal("10;8;6;4;2;0;b;;c", p.ParList)
+        ' Bounds that round alike, a negative upper bound, a start with more decimals than the step.
+        p.ParList = "2.5 to 2 step 0.5;-20 to -21 step 0.5;0.5 to 2.5 step 1"
+        Assert.Equal("2.5;2.0;-20;-20.5;-21.0;0.5;1.5;2.5", p.ParList)
         p.ParList = ""
         Assert.Empty(p.ParListArr)
     End Sub
@@ -38,7 +41,15 @@ Public Class DeviceTests
         File.Delete(Misc.DevicePath & "Edited.dv2")
         Using editor As New FormSetDevice
             editor.Show()
+            ' Before any device, and on an empty list, the toolbar changes nothing.
+            For Each button As ToolStripButton In {editor.BttnAdd, editor.BttnInsert, editor.BttnDelete}
+                button.PerformClick()
+            Next
             editor.BttnNewDevice.PerformClick()
+            editor.ComboData.SelectedItem = "SetPoints"
+            editor.BttnInsert.PerformClick()
+            editor.BttnDelete.PerformClick()
+            editor.ComboData.SelectedItem = "Parameters"
             editor.BttnAdd.PerformClick()
             ' An edit in the grid, ended with Enter as the user ends it: the grid moves down.
             Dim grid As DataGridView = CType(editor.Controls.Find("DeviceGridView", False)(0), DataGridView)
@@ -71,7 +82,11 @@ Public Class DeviceTests
     Public Sub Family1DeviceSavedAsFamily2KeepsItsTypes()
         Dim old As New DeviceFamily1(1, 2, New Boolean() {False, True, False})
         AddParameters(old, Parameter.ParType.No_Decs_Temp, Parameter.ParType.One_Dec_Temp, Parameter.ParType.Speed)
+        Dim mode As New Parameter(old, "Mode", "Off;a;b;c;d")
+        mode.Min = 3
+        old.Parameters.Add(mode)
         old.SetPoints.Add(New SetPoint(old, "SP1", 0, 500, False))
+        Assert.Equal("", CType(old.SetPoints(0), SetPoint).Ref_Sensor_Name)
         File.Delete(Misc.DevicePath & "Legacy.dv2")
         Using fs As New FileStream(Misc.DevicePath & "Legacy.dv1", FileMode.Create)
             Call New BinaryFormatter().Serialize(fs, old)
@@ -80,19 +95,31 @@ Public Class DeviceTests
         Dim dev1 As Device = Device.LoadDevice("Legacy")
         Assert.IsType(Of DeviceFamily1)(dev1)
         CType(dev1, DeviceFamily1).SaveDevice("Legacy.dv2")
+        ' Saving again finds the legacy device as it was: its text list is trimmed in the file only.
+        CType(dev1, DeviceFamily1).SaveDevice("Legacy.dv2")
+        Assert.Equal("Off;a;b;c;d", CType(dev1.Parameters(5), Parameter).ParList)
         Dim dev2 As DeviceFamily2 = CType(Device.LoadDevice("Legacy"), DeviceFamily2)
+        Dim trimmed As Parameter = CType(dev2.Parameters(5), Parameter)
+        Assert.Equal({"c;d", "3", "4"}, {trimmed.ParList, trimmed.Min.ToString, trimmed.Max.ToString})
 
         Dim types As New List(Of Parameter.ParType)
         For Each p As Parameter In dev2.Parameters
             types.Add(p.Type)
         Next
         Assert.Equal({Parameter.ParType.Text, Parameter.ParType.No_Decs, Parameter.ParType.No_Decs_Temp,
-                      Parameter.ParType.One_Dec_Temp, Parameter.ParType.Speed}, types.ToArray())
+                      Parameter.ParType.One_Dec_Temp, Parameter.ParType.Speed, Parameter.ParType.Text}, types.ToArray())
         Dim sens As Sensor = CType(dev2.Sensor(0), Sensor)
         Assert.Equal(1, sens.Index)
         Assert.Equal(2, sens.DP)
         Assert.Equal({False, True, False}, sens.TempSensor)
         Assert.Equal(500, sens.Max)
+
+        ' A device file that holds an object of another type is refused.
+        old.ToolTips.Add(New Version(1, 0))
+        Using fs As New FileStream(Misc.DevicePath & "Foreign.dv1", FileMode.Create)
+            Call New BinaryFormatter().Serialize(fs, old)
+        End Using
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() Device.LoadDevice("Foreign"))
     End Sub
 
     <Fact>
@@ -149,6 +176,9 @@ Public Class DeviceTests
         Assert.Equal(255, dev.ValidatePar(p(5), "ff"))
         Assert.Equal(10000, dev.ValidatePar(p(6), "12345"))
         Assert.Equal(3, dev.ValidatePar(p(1), "9"))
+        ' The D.P. parameter is a parameter number from 1.
+        dev.DP_Par = 0
+        Assert.Equal("25.0", dev.FormatPar(p(2), 250))
     End Sub
 
     <Fact>
@@ -187,5 +217,19 @@ Public Class DeviceTests
         Assert.Equal(-1000, dev.ValidatePar(p(6), "-5", 0))
         Assert.Equal(42, dev.ValidatePar(p(6), "1.2x", 42))
         Assert.Equal(3, dev.ValidatePar(p(1), "9", 0))
+
+        ' A setpoint that follows a multi-type parameter takes the type chosen there.
+        Dim multi As New Parameter(dev, "Multi", Parameter.ParType.MultiType, 0, 1)
+        multi.TypeListArr = {Parameter.ParType.No_Decs, Parameter.ParType.One_Dec}
+        dev.Parameters.Add(multi)
+        dev.Configuration = New Configuration(dev, "Test")
+        dev.Configuration(0) = 1
+        dev.Configuration(8) = 1
+        Dim sp As New SetPoint(dev)
+        sp.Ref_Parameter = 9
+        Assert.Equal(25, dev.ValidateSetPoint(sp, "2.5", 0))
+        ' A sensor may read the last parameter.
+        sens.Index = 9
+        Assert.Equal("Multi", sens.Name)
     End Sub
 End Class
