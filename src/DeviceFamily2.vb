@@ -455,7 +455,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
     Private Function Validate_Time(ByVal param As Parameter, ByVal input As String, ByVal defaultValue As Integer) As Integer
         Dim max As Integer
-        Dim newSet As Integer
+        Dim newSet As Double
         Dim split As String() = New String(1) {"", ""}
 
         input = input.Replace(","c, "."c)
@@ -469,10 +469,10 @@ Imports System.Runtime.Serialization.Formatters.Binary
         If m.Success = True Then
             If m.Value.Contains(".") = True Then
                 split = CStr(m.Value).Split("."c)
-                newSet = CInt(split(1)) + (CInt(split(0)) * 60)
+                newSet = CDbl(split(1)) + (CDbl(split(0)) * 60)
             Else
                 split(0) = CStr(m.Value)
-                newSet = CInt(split(0))
+                newSet = CDbl(split(0))
             End If
             If newSet < param.Min Then
                 Return param.Min
@@ -488,7 +488,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
     Private Function Validate_Time(ByVal sp As SetPoint, ByVal input As String, ByVal sens As Sensor, ByVal defaultValue As Integer) As Integer
         Dim max As Integer
-        Dim newSet As Integer
+        Dim newSet As Double
         Dim split As String() = New String(1) {"", ""}
         Dim e, s As Integer
         input = input.Replace(","c, "."c)
@@ -517,10 +517,10 @@ Imports System.Runtime.Serialization.Formatters.Binary
         If m.Success = True Then
             If m.Value.Contains(".") Then
                 split = CStr(m.Value).Split("."c)
-                newSet = CInt(split(1)) + (CInt(split(0)) * 60)
+                newSet = CDbl(split(1)) + (CDbl(split(0)) * 60)
             Else
                 split(0) = CStr(m.Value)
-                newSet = CInt(split(0))
+                newSet = CDbl(split(0))
             End If
             If newSet < s Then
                 Return s
