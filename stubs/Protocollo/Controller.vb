@@ -53,12 +53,10 @@ Friend Class Controller
     ''' </summary>
     Public Sub Transact(ByVal t As Task)
         Dim address As Integer = t.StartAddress
+        Dim oneWord As Boolean = t.Type = Task.TaskType.WriteSingleRegister
         SyncLock registers
-            For i As Integer = 0 To t.Buffer.Length - 1
-                If t.Type = Task.TaskType.WriteSingleRegister Then
-                    registers(address) = t.Buffer(0)
-                    Exit For
-                ElseIf t.Type = Task.TaskType.WriteMultipleRegisters Then
+            For i As Integer = 0 To If(oneWord, 0, t.Buffer.Length - 1)
+                If oneWord OrElse t.Type = Task.TaskType.WriteMultipleRegisters Then
                     registers(address + i) = t.Buffer(i)
                 Else
                     Dim value As Int16 = 0
