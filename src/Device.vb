@@ -349,7 +349,7 @@
                 If (bmpFile.Extension = ".bmp") Then
                     ' Scaled to 65 by 22 pixels; white becomes transparent.
                     Using original As New Bitmap(value)
-                        m_Bitmap = New Bitmap(CType(original, Image), bitmapWidth, bitmapHeight)
+                        m_Bitmap = New Bitmap(original, bitmapWidth, bitmapHeight)
                     End Using
                     m_Bitmap.MakeTransparent(Color.White)
                 End If

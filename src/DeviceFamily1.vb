@@ -580,7 +580,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                 Return (Validate_One_Dec(setPnt, value, True))
             End If
         Else
-            Select Case CInt(Me.Configuration(m_DP_Par - 1))
+            Select Case Me.Configuration(m_DP_Par - 1)
                 Case 0
                     Return Validate_No_Decs(setPnt, value, False)
                 Case 1

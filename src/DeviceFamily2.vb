@@ -468,10 +468,10 @@ Imports System.Runtime.Serialization.Formatters.Binary
         End If
         If m.Success = True Then
             If m.Value.Contains(".") = True Then
-                split = CStr(m.Value).Split("."c)
+                split = m.Value.Split("."c)
                 newSet = CDbl(split(1)) + (CDbl(split(0)) * 60)
             Else
-                split(0) = CStr(m.Value)
+                split(0) = m.Value
                 newSet = CDbl(split(0))
             End If
             If newSet < param.Min Then
@@ -516,10 +516,10 @@ Imports System.Runtime.Serialization.Formatters.Binary
         End If
         If m.Success = True Then
             If m.Value.Contains(".") Then
-                split = CStr(m.Value).Split("."c)
+                split = m.Value.Split("."c)
                 newSet = CDbl(split(1)) + (CDbl(split(0)) * 60)
             Else
-                split(0) = CStr(m.Value)
+                split(0) = m.Value
                 newSet = CDbl(split(0))
             End If
             If newSet < s Then

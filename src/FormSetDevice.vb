@@ -893,8 +893,8 @@ Public Class FormSetDevice
             DirectCast(thisDev, DeviceFamily1).Sen_Par = CInt(ComboSenPar.Text)
             ' Sen_Par is a 1-based parameter number. For example, 3 reads Parameters(2). Values
             ' outside 1 to Parameters.Count leave the checklist unchanged.
-            If DirectCast(thisDev, DeviceFamily1).Sen_Par >= 1 AndAlso DirectCast(thisDev, DeviceFamily1).Sen_Par <= DirectCast(thisDev, DeviceFamily1).Parameters.Count Then
-                param = DirectCast(DirectCast(thisDev, DeviceFamily1).Parameters(DirectCast(thisDev, DeviceFamily1).Sen_Par - 1), Parameter)
+            If DirectCast(thisDev, DeviceFamily1).Sen_Par >= 1 AndAlso DirectCast(thisDev, DeviceFamily1).Sen_Par <= thisDev.Parameters.Count Then
+                param = DirectCast(thisDev.Parameters(DirectCast(thisDev, DeviceFamily1).Sen_Par - 1), Parameter)
                 ChckLstTempPar.Items.Clear()
                 ' The checklist is replaced by that parameter's list entries. Checks are applied
                 ' by position from TempSensor, and entries beyond its length stay unchecked.

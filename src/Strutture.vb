@@ -191,10 +191,10 @@ Public Class Device
         ' Configuration is returned.
         If IO.File.Exists(nomeFile + ".dv2") Then
             dev = DeviceFamily2.LoadDeviceFamily(nomeFile + ".dv2")
-            CType(dev, DeviceFamily2).Configuration = New Configuration(dev, deviceName)
+            dev.Configuration = New Configuration(dev, deviceName)
         ElseIf IO.File.Exists(nomeFile + ".dv1") Then
             dev = DeviceFamily1.LoadDeviceFamily(nomeFile + ".dv1")
-            CType(dev, DeviceFamily1).Configuration = New Configuration(dev, deviceName)
+            dev.Configuration = New Configuration(dev, deviceName)
         End If
         Return dev
     End Function
@@ -207,10 +207,10 @@ Public Class Device
             dev = DeviceFamily2.LoadDeviceFamily(nomeFile + ".dv2")
             ' The given configuration is attached as is; its arrays and Modified flag are not
             ' adjusted to this device.
-            CType(dev, DeviceFamily2).Configuration = conf
+            dev.Configuration = conf
         ElseIf IO.File.Exists(nomeFile + ".dv1") Then
             dev = DeviceFamily1.LoadDeviceFamily(nomeFile + ".dv1")
-            CType(dev, DeviceFamily1).Configuration = conf
+            dev.Configuration = conf
         End If
         Return dev
     End Function
