@@ -119,11 +119,9 @@
             Dim rangeArr() As String
             Dim tmpArr() As String
             Dim count As Integer = 0
-            Dim nullVal As Integer
 
             ' Nothing or "" yields an empty list and a 0..0 range.
-            If ((value Is Nothing) OrElse (value.Equals(""))) Then nullVal = 0 Else nullVal = 1
-            If (nullVal) Then
+            If Not String.IsNullOrEmpty(value) Then
                 ' Carichiamo solo variabili TIPO TESTO
 
                 ' Estraiamo tutti i parametri, separati dal carattere ";"
@@ -222,7 +220,6 @@
         Get
             ' Restituisce una stringa disponibile nel ColumnEditor
             Dim tmpArr() As String
-            Dim tmpStr As String = ""
             Dim paramSensorIndex As Integer
 
             ' MultiType parameters list type names; all others list, for each sensor, the name of

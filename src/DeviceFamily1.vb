@@ -51,7 +51,6 @@ Imports System.Runtime.Serialization.Formatters.Binary
     End Sub
 
     Public Sub New(ByVal senP As Integer, ByVal decP As Integer, ByVal tempS As Boolean())
-        m_TempSensor = {True}
         m_Sen_Par = senP
         m_DP_Par = decP
         m_TempSensor = tempS
@@ -111,7 +110,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
     End Sub
 
     Public Shared Function LoadDeviceFamily(ByVal filePath As String) As DeviceFamily1
-        Dim famDev As New DeviceFamily1
+        Dim famDev As DeviceFamily1
         Using fs As New FileStream(filePath, FileMode.Open)
             Dim formatter As New BinaryFormatter
             formatter.Binder = New DeviceBinder
@@ -123,7 +122,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
     Public Shared Function LoadDeviceFamily(ByVal conf As Configuration) As DeviceFamily1
         Dim aFileName As String = Misc.DevicePath & conf.DeviceName & ".dv1"
-        Dim famDev As New DeviceFamily1
+        Dim famDev As DeviceFamily1
         Using fs As New FileStream(aFileName, FileMode.Open)
             Dim formatter As New BinaryFormatter
             formatter.Binder = New DeviceBinder

@@ -34,7 +34,6 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Dim fs As System.IO.FileStream
         Dim bin As BinaryFormatter
         Dim d As DeviceFamily2
-        d = New DeviceFamily2()
         fs = New System.IO.FileStream(filePath, System.IO.FileMode.Open)
         Using fs
             bin = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
@@ -63,7 +62,6 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Dim d As DeviceFamily2
         Dim filePath As String
         filePath = Misc.DevicePath + conf.DeviceName + ".dv2"
-        d = New DeviceFamily2()
         fs = New System.IO.FileStream(filePath, System.IO.FileMode.Open)
         Using fs
             bin = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter

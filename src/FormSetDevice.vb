@@ -405,7 +405,6 @@ Public Class FormSetDevice
         Dim dev As DeviceFamily2 = DirectCast(thisDev, DeviceFamily2)
         Dim param As Parameter = DirectCast(dev.Parameters(indPar), Parameter)
         Dim parList() As String = param.ParListArr
-        Dim sensList() As Integer = param.SensorListArr
         Dim i, ii, xPos, yPos, ScrSizeH As Integer
 
         xPos = 10
@@ -546,7 +545,6 @@ Public Class FormSetDevice
         ' Sensor.Index is a 1-based parameter number, so 1 refers to Parameters(0).
         Dim param As Parameter = DirectCast(dev.Parameters(sens.Index - 1), Parameter)
         Dim parList() As String = param.ParListArr
-        Dim TempSensArr As Boolean() = sens.TempSensor
         Dim i As Integer
 
         ' ParListArr of the referenced parameter must not be Nothing here. The first entry reuses

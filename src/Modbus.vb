@@ -503,7 +503,7 @@ Public Class Modbus
     ''' filling a detached array.
     ''' </summary>
     Private Sub SetTasks(ByVal dev As Device)
-        Dim param As Parameter, startInd As Integer
+        Dim param As Parameter
         Dim setp As SetPoint
         With dev
             'Creation of tasks:
@@ -566,7 +566,6 @@ Public Class Modbus
                 ' Write tasks are created only for defined parameters, and all of them share
                 ' parWriteArr or parWriteLArr.
                 If param.Type <> Parameter.ParType.Undefined Then
-                    startInd = Math.Abs(param.ModbusAddress) - firstWordMB
                     If param.ModbusAddress >= 0 Then
                         parameterWriteTask(i) = New Task(mySlaveID, Task.TaskType.WriteSingleRegister, param.ModbusAddress,
                                                          parWriteArr, 10, "Write_parameter_" + Math.Abs(param.ModbusAddress).ToString)
