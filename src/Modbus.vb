@@ -301,7 +301,7 @@ Public Class Modbus
     End Function
 
     Public Function WriteParameter(ByVal paramInd As Integer, ByVal value As Integer) As Boolean
-        Dim vBy() As Byte, low As Int16, high As Int16
+        Dim vBy() As Byte, upperWord As Int16, lowerWord As Int16
         ' paramInd follows dev.Parameters order; entries for Undefined parameters stay Nothing.
         Dim i As Integer = Math.Abs(parameterWriteTask(paramInd).StartAddress) - firstWordMB
 
@@ -312,20 +312,18 @@ Public Class Modbus
             modbusArray(i)(0) = value
             parWriteArr(0) = value
         Else
-            ' Despite their names, high receives bits 0-15 and low bits 16-31. The upper half goes
-            ' to word i, matching GetWordModbus, so 65538 gives word i = 1 and word i+1 = 2.
+            ' The upper half goes to word i, matching GetWordModbus, so 65538 gives word i = 1
+            ' and word i+1 = 2.
             vBy = BitConverter.GetBytes(value)
-            high = BitConverter.ToInt16(vBy, 0) 'lsb
-            low = BitConverter.ToInt16(vBy, 2) 'msb
+            lowerWord = BitConverter.ToInt16(vBy, 0) 'lsb
+            upperWord = BitConverter.ToInt16(vBy, 2) 'msb
 
-            modbusArray(i)(0) = low
-            modbusArray(i + 1)(0) = high
+            modbusArray(i)(0) = upperWord
+            modbusArray(i + 1)(0) = lowerWord
 
-            parWriteLArr(0) = low
-            parWriteLArr(1) = high
+            parWriteLArr(0) = upperWord
+            parWriteLArr(1) = lowerWord
         End If
-
-        'low -> little endian -> writing the string would be from low to high
 
         myProtocol.EnableTasks(parameterWriteTask(paramInd)) 'we make the communication
 
