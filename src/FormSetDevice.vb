@@ -251,35 +251,35 @@ Public Class FormSetDevice
             If thisDev.ToolTips.Count > 0 Then
                 DeviceGridView.DataSource = thisDev.ToolTips
 
-                Dim ColumnTest = New DataGridViewTextBoxColumn()
-                ColumnTest.DataPropertyName = "en"
-                ColumnTest.Name = "English"
-                ColumnTest.Width = 500
-                DeviceGridView.Columns.Add(ColumnTest)
+                Dim ColumnEn = New DataGridViewTextBoxColumn()
+                ColumnEn.DataPropertyName = "en"
+                ColumnEn.Name = "English"
+                ColumnEn.Width = 500
+                DeviceGridView.Columns.Add(ColumnEn)
 
-                Dim ColumnTest1 = New DataGridViewTextBoxColumn()
-                ColumnTest1.DataPropertyName = "it"
-                ColumnTest1.Name = "Italiano"
-                ColumnTest1.Width = 500
-                DeviceGridView.Columns.Add(ColumnTest1)
+                Dim ColumnIt = New DataGridViewTextBoxColumn()
+                ColumnIt.DataPropertyName = "it"
+                ColumnIt.Name = "Italiano"
+                ColumnIt.Width = 500
+                DeviceGridView.Columns.Add(ColumnIt)
 
-                Dim ColumnTest2 = New DataGridViewTextBoxColumn()
-                ColumnTest2.DataPropertyName = "de"
-                ColumnTest2.Name = "Deutsch"
-                ColumnTest2.Width = 500
-                DeviceGridView.Columns.Add(ColumnTest2)
+                Dim ColumnDe = New DataGridViewTextBoxColumn()
+                ColumnDe.DataPropertyName = "de"
+                ColumnDe.Name = "Deutsch"
+                ColumnDe.Width = 500
+                DeviceGridView.Columns.Add(ColumnDe)
 
-                Dim ColumnTest3 = New DataGridViewTextBoxColumn()
-                ColumnTest3.DataPropertyName = "fr"
-                ColumnTest3.Name = "Français"
-                ColumnTest3.Width = 100
-                DeviceGridView.Columns.Add(ColumnTest3)
+                Dim ColumnFr = New DataGridViewTextBoxColumn()
+                ColumnFr.DataPropertyName = "fr"
+                ColumnFr.Name = "Français"
+                ColumnFr.Width = 100
+                DeviceGridView.Columns.Add(ColumnFr)
 
-                Dim ColumnTest4 = New DataGridViewTextBoxColumn()
-                ColumnTest4.DataPropertyName = "es"
-                ColumnTest4.Name = "Español"
-                ColumnTest4.Width = 100
-                DeviceGridView.Columns.Add(ColumnTest4)
+                Dim ColumnEs = New DataGridViewTextBoxColumn()
+                ColumnEs.DataPropertyName = "es"
+                ColumnEs.Name = "Español"
+                ColumnEs.Width = 100
+                DeviceGridView.Columns.Add(ColumnEs)
             End If
 
         ElseIf ComboData.SelectedItem.ToString.Equals("Processes") Then
@@ -326,10 +326,10 @@ Public Class FormSetDevice
 
                 DeviceGridView.DataSource = thisDev.IdWords
 
-                Dim ColumnName = New DataGridViewTextBoxColumn()
-                ColumnName.DataPropertyName = "Address"
-                ColumnName.Name = "Modbus address"
-                DeviceGridView.Columns.Add(ColumnName)
+                Dim ColumnAddress = New DataGridViewTextBoxColumn()
+                ColumnAddress.DataPropertyName = "Address"
+                ColumnAddress.Name = "Modbus address"
+                DeviceGridView.Columns.Add(ColumnAddress)
 
                 Dim ColumnValue = New DataGridViewTextBoxColumn()
                 ColumnValue.DataPropertyName = "Value"
@@ -401,7 +401,7 @@ Public Class FormSetDevice
     ''' <param name="indPar">Parameter index</param>
     ''' <param name="chk">FormCheck</param>
     ''' <remarks></remarks>
-    Private Sub CreateFormChek_SensorIndex(ByVal indPar As Integer, ByVal chk As FormCheck)
+    Private Sub CreateFormCheck_SensorIndex(ByVal indPar As Integer, ByVal chk As FormCheck)
         Dim dev As DeviceFamily2 = DirectCast(thisDev, DeviceFamily2)
         Dim param As Parameter = DirectCast(dev.Parameters(indPar), Parameter)
         Dim parList() As String = param.ParListArr
@@ -472,7 +472,7 @@ Public Class FormSetDevice
     ''' <param name="indPar">Parameter index</param>
     ''' <param name="chk">FormCheck</param>
     ''' <remarks></remarks>
-    Private Sub CreateFormChek_MultiType(ByVal indPar As Integer, ByVal chk As FormCheck)
+    Private Sub CreateFormCheck_MultiType(ByVal indPar As Integer, ByVal chk As FormCheck)
         Dim dev As DeviceFamily2 = DirectCast(thisDev, DeviceFamily2)
         Dim param As Parameter = DirectCast(dev.Parameters(indPar), Parameter)
         Dim parList() As String = param.ParListArr
@@ -621,7 +621,7 @@ Public Class FormSetDevice
     Private Sub DeviceGridView_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DeviceGridView.CellEndEdit
         ' The Point holds the row index in X and the column index in Y. It records the first
         ' visible cell so the view can be scrolled back after the refresh.
-        Dim CurrentCellAddress As New Point(DeviceGridView.FirstDisplayedCell.RowIndex, DeviceGridView.FirstDisplayedCell.ColumnIndex)
+        Dim FirstCellAddress As New Point(DeviceGridView.FirstDisplayedCell.RowIndex, DeviceGridView.FirstDisplayedCell.ColumnIndex)
         If ComboData.SelectedItem.ToString.Equals("Sensors") Then
             Dim cm As CurrencyManager = DirectCast(DeviceGridView.BindingContext(DirectCast(thisDev, DeviceFamily2).Sensor), CurrencyManager)
             cm.Refresh()
@@ -631,7 +631,7 @@ Public Class FormSetDevice
         End If
 
         ' This brings the rows the user was looking at back into view after the binding refresh.
-        DeviceGridView.FirstDisplayedCell = DeviceGridView.Rows(CurrentCellAddress.X).Cells(CurrentCellAddress.Y)
+        DeviceGridView.FirstDisplayedCell = DeviceGridView.Rows(FirstCellAddress.X).Cells(FirstCellAddress.Y)
         DeviceGridView.ClearSelection()
     End Sub
 
@@ -999,7 +999,7 @@ Public Class FormSetDevice
                     ' MultiType parameters edit a type for each list entry; all other types edit a
                     ' sensor index for each entry.
                     If Param.Type = Parameter.ParType.MultiType Then 'MultiType
-                        CreateFormChek_MultiType(e.RowIndex, dialogoChk)
+                        CreateFormCheck_MultiType(e.RowIndex, dialogoChk)
                         If dialogoChk.ShowDialog = DialogResult.OK Then
                             ' ReDim to -1 gives an empty array rather than Nothing, so the Length
                             ' comparison below can run.
@@ -1017,7 +1017,7 @@ Public Class FormSetDevice
                         End If
                         dialogoChk.Dispose()
                     Else
-                        CreateFormChek_SensorIndex(e.RowIndex, dialogoChk)
+                        CreateFormCheck_SensorIndex(e.RowIndex, dialogoChk)
                         If dialogoChk.ShowDialog = DialogResult.OK Then
 
                             Dim ParList() As String

@@ -1,7 +1,7 @@
 Public NotInheritable Class SplashScreen
 
 #Region "Private"
-    Private Sub SplashScreen1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub SplashScreen_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Set the dialog text based on the application info from the project file.
         Me.MainLayoutPanel.BackgroundImageLayout = ImageLayout.Center
         Me.MainLayoutPanel.BackgroundImage = My.Resources.banner_omega
