@@ -86,33 +86,33 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
     Public Function ValidatePar(ByVal param As Parameter, ByVal input As String, ByVal defaultValue As Integer) As Integer
         Dim type As Parameter.ParType
-        Dim cs As Integer
-        Dim m As Parameter
+        Dim refIndex As Integer
+        Dim refPar As Parameter
         Dim sensorIdx As Integer
-        Dim S As Sensor
+        Dim sens As Sensor
         If param.Type = Parameter.ParType.MultiType Then
             If param.Ref_Parameter > 0 Then
-                m = CType(Misc.ActDevice.Parameters(param.Ref_Parameter - 1), Parameter)
-                If m.Type = Parameter.ParType.MultiType Then
-                    cs = Configuration(param.Ref_Parameter - 1)
-                    type = m.TypeListArr(cs)
+                refPar = CType(Misc.ActDevice.Parameters(param.Ref_Parameter - 1), Parameter)
+                If refPar.Type = Parameter.ParType.MultiType Then
+                    refIndex = Configuration(param.Ref_Parameter - 1)
+                    type = refPar.TypeListArr(refIndex)
                 Else
                     type = Parameter.ParType.Text
                 End If
             Else
                 type = Parameter.ParType.Text
             End If
-            S = Nothing
+            sens = Nothing
         Else
             type = param.Type
             If param.Ref_Sensor > 0 AndAlso Sensor.Count > 0 Then
                 sensorIdx = param.Ref_Sensor - 1
             Else
                 If param.Ref_Parameter > 0 Then
-                    m = CType(Misc.ActDevice.Parameters(param.Ref_Parameter - 1), Parameter)
-                    cs = Configuration(param.Ref_Parameter - 1)
-                    If cs < m.SensorListArr.Length Then
-                        sensorIdx = m.SensorListArr(cs)
+                    refPar = CType(Misc.ActDevice.Parameters(param.Ref_Parameter - 1), Parameter)
+                    refIndex = Configuration(param.Ref_Parameter - 1)
+                    If refIndex < refPar.SensorListArr.Length Then
+                        sensorIdx = refPar.SensorListArr(refIndex)
                     Else
                         sensorIdx = 0
                     End If
@@ -121,9 +121,9 @@ Imports System.Runtime.Serialization.Formatters.Binary
                 End If
             End If
             If Sensor.Count > 0 Then
-                S = CType(Sensor(sensorIdx), Sensor)
+                sens = CType(Sensor(sensorIdx), Sensor)
             Else
-                S = Nothing
+                sens = Nothing
             End If
         End If
         Select Case type
@@ -140,11 +140,11 @@ Imports System.Runtime.Serialization.Formatters.Binary
             Case Parameter.ParType.Three_Decs
                 Return Validate_Three_Decs(param, input, defaultValue)
             Case Parameter.ParType.No_Decs_Temp
-                If (Not S Is Nothing) Then
-                    If (S.TempSensor(Configuration(S.Index - 1) - CType(Misc.ActDevice.Parameters(S.Index - 1), Parameter).Min)) Then
+                If (Not sens Is Nothing) Then
+                    If (sens.TempSensor(Configuration(sens.Index - 1) - CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Min)) Then
                         Return Validate_No_Decs(param, input, defaultValue)
                     Else
-                        Select Case (Configuration(S.DP - 1))
+                        Select Case (Configuration(sens.DP - 1))
                             Case 0
                                 Return Validate_No_Decs(param, input, defaultValue)
                             Case 1
@@ -161,11 +161,11 @@ Imports System.Runtime.Serialization.Formatters.Binary
                     Return Validate_No_Decs(param, input, defaultValue)
                 End If
             Case Parameter.ParType.One_Dec_Temp
-                If (Not S Is Nothing) Then
-                    If (S.TempSensor(Configuration(S.Index - 1) - CType(Misc.ActDevice.Parameters(S.Index - 1), Parameter).Min)) Then
+                If (Not sens Is Nothing) Then
+                    If (sens.TempSensor(Configuration(sens.Index - 1) - CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Min)) Then
                         Return Validate_One_Dec(param, input, defaultValue)
                     Else
-                        Select Case (Configuration(S.DP - 1))
+                        Select Case (Configuration(sens.DP - 1))
                             Case 0
                                 Return Validate_No_Decs(param, input, defaultValue)
                             Case 1
@@ -203,32 +203,32 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
     Private Function Validate_No_Decs(ByVal sp As SetPoint, ByVal input As String, ByVal sens As Sensor, ByVal defaultValue As Integer) As Integer
         Dim newSetPoint As Integer
-        Dim s As Integer
-        Dim e As Integer
+        Dim minL As Integer
+        Dim maxL As Integer
         input = input.Replace(","c, "."c)
         Dim rgx As New System.Text.RegularExpressions.Regex("\A([-]{0,1}\d+)\z")
         Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         If sens.Indexed Then
             If sens.Min > 0 AndAlso sens.Min < VisibleParameters Then
-                s = Configuration(sens.Min - 1)
+                minL = Configuration(sens.Min - 1)
             Else
-                s = sens.Min
+                minL = sens.Min
             End If
             If sens.Max > 0 AndAlso sens.Max < VisibleParameters Then
-                e = Configuration(sens.Max - 1)
+                maxL = Configuration(sens.Max - 1)
             Else
-                e = sens.Max
+                maxL = sens.Max
             End If
 
         Else
-            s = sens.Min
-            e = sens.Max
+            minL = sens.Min
+            maxL = sens.Max
         End If
         If m.Success Then
-            If CDbl(m.Value) < s Then
-                newSetPoint = s
-            ElseIf CDbl(m.Value) > e Then
-                newSetPoint = e
+            If CDbl(m.Value) < minL Then
+                newSetPoint = minL
+            ElseIf CDbl(m.Value) > maxL Then
+                newSetPoint = maxL
             Else
                 newSetPoint = CInt(m.Value)
             End If
@@ -279,42 +279,42 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
     Private Function Validate_One_Dec(ByVal sp As SetPoint, ByVal input As String, ByVal sens As Sensor, ByVal defaultValue As Integer) As Integer
         Dim newSetPoint As Double
-        Dim s, e As Integer
+        Dim minL, maxL As Integer
         input = input.Replace(","c, "."c)
         If sens.Indexed Then
             If sens.Min > 0 AndAlso sens.Min < VisibleParameters Then
-                s = Configuration(sens.Min - 1)
+                minL = Configuration(sens.Min - 1)
             Else
-                s = sens.Min
+                minL = sens.Min
             End If
             If sens.Max > 0 AndAlso sens.Max < VisibleParameters Then
-                e = Configuration(sens.Max - 1)
+                maxL = Configuration(sens.Max - 1)
             Else
-                e = sens.Max
+                maxL = sens.Max
             End If
         Else
-            s = sens.Min
-            e = sens.Max
+            minL = sens.Min
+            maxL = sens.Max
         End If
         If sens.TempSensor(Configuration(sens.Index - 1) - CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Min) Then
-            If s > 3200 Then
-                s = 32000
+            If minL > 3200 Then
+                minL = 32000
             Else
-                s = s * 10
+                minL = minL * 10
             End If
-            If e > 3200 Then
-                e = 32000
+            If maxL > 3200 Then
+                maxL = 32000
             Else
-                e = e * 10
+                maxL = maxL * 10
             End If
         End If
         Dim rgx As New System.Text.RegularExpressions.Regex("\A([-]{0,1}\d+([.]\d){0,1})\z")
         Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         If m.Success Then
-            If Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 10 < s Then
-                newSetPoint = s
-            ElseIf Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 10 > e Then
-                newSetPoint = e
+            If Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 10 < minL Then
+                newSetPoint = minL
+            ElseIf Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 10 > maxL Then
+                newSetPoint = maxL
             Else
                 newSetPoint = Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 10
             End If
@@ -345,30 +345,30 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
     Private Function Validate_Two_Decs(ByVal sp As SetPoint, ByVal input As String, ByVal sens As Sensor, ByVal defaultValue As Integer) As Integer
         Dim newSetPoint As Double
-        Dim s, e As Integer
+        Dim minL, maxL As Integer
         input = input.Replace(","c, "."c)
         If sens.Indexed Then
             If sens.Min > 0 AndAlso sens.Min < VisibleParameters Then
-                s = Configuration(sens.Min - 1)
+                minL = Configuration(sens.Min - 1)
             Else
-                s = sens.Min
+                minL = sens.Min
             End If
             If sens.Max > 0 AndAlso sens.Max < VisibleParameters Then
-                e = Configuration(sens.Max - 1)
+                maxL = Configuration(sens.Max - 1)
             Else
-                e = sens.Max
+                maxL = sens.Max
             End If
         Else
-            s = sens.Min
-            e = sens.Max
+            minL = sens.Min
+            maxL = sens.Max
         End If
         Dim rgx As New System.Text.RegularExpressions.Regex("\A([-]{0,1}\d+([.]\d{1,2}){0,1})\z")
         Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         If m.Success Then
-            If Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 100 < s Then
-                newSetPoint = s
-            ElseIf Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 100 > e Then
-                newSetPoint = e
+            If Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 100 < minL Then
+                newSetPoint = minL
+            ElseIf Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 100 > maxL Then
+                newSetPoint = maxL
             Else
                 newSetPoint = Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 100
             End If
@@ -399,30 +399,30 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
     Private Function Validate_Three_Decs(ByVal sp As SetPoint, ByVal input As String, ByVal sens As Sensor, ByVal defaultValue As Integer) As Integer
         Dim newSetPoint As Double
-        Dim s, e As Integer
+        Dim minL, maxL As Integer
         input = input.Replace(","c, "."c)
         If sens.Indexed Then
             If sens.Min > 0 AndAlso sens.Min < VisibleParameters Then
-                s = Configuration(sens.Min - 1)
+                minL = Configuration(sens.Min - 1)
             Else
-                s = sens.Min
+                minL = sens.Min
             End If
             If sens.Max > 0 AndAlso sens.Max < VisibleParameters Then
-                e = Configuration(sens.Max - 1)
+                maxL = Configuration(sens.Max - 1)
             Else
-                e = sens.Max
+                maxL = sens.Max
             End If
         Else
-            s = sens.Min
-            e = sens.Max
+            minL = sens.Min
+            maxL = sens.Max
         End If
         Dim rgx As New System.Text.RegularExpressions.Regex("\A([-]{0,1}\d+([.]\d{1,3}){0,1})\z")
         Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         If m.Success Then
-            If Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 1000 < s Then
-                newSetPoint = s
-            ElseIf Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 1000 > e Then
-                newSetPoint = e
+            If Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 1000 < minL Then
+                newSetPoint = minL
+            ElseIf Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 1000 > maxL Then
+                newSetPoint = maxL
             Else
                 newSetPoint = Double.Parse(m.Value, System.Globalization.CultureInfo.InvariantCulture) * 1000
             End If
@@ -488,29 +488,29 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Dim max As Integer
         Dim newSet As Double
         Dim split As String() = New String(1) {"", ""}
-        Dim e, s As Integer
+        Dim maxL, minL As Integer
         input = input.Replace(","c, "."c)
         Dim rgx As New System.Text.RegularExpressions.Regex("\A((\d{1,2}[.]){0,1}\d+)\z")
         Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         If sens.Indexed Then
             If sens.Min > 0 AndAlso sens.Min < VisibleParameters Then
-                s = Configuration(sens.Min - 1)
+                minL = Configuration(sens.Min - 1)
             Else
-                s = sens.Min
+                minL = sens.Min
             End If
             If sens.Max > 0 AndAlso sens.Max < VisibleParameters Then
-                e = Configuration(sens.Max - 1)
+                maxL = Configuration(sens.Max - 1)
             Else
-                e = sens.Max
+                maxL = sens.Max
             End If
         Else
-            s = sens.Min
-            e = sens.Max
+            minL = sens.Min
+            maxL = sens.Max
         End If
-        If e > 5999 Then
+        If maxL > 5999 Then
             max = 5999
         Else
-            max = e
+            max = maxL
         End If
         If m.Success = True Then
             If m.Value.Contains(".") Then
@@ -520,8 +520,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
                 split(0) = m.Value
                 newSet = CDbl(split(0))
             End If
-            If newSet < s Then
-                Return s
+            If newSet < minL Then
+                Return minL
             ElseIf newSet > max Then
                 Return max
             Else
@@ -533,33 +533,33 @@ Imports System.Runtime.Serialization.Formatters.Binary
     End Function
     Public Function FormatPar(ByVal param As Parameter, ByVal value As Integer) As String
         Dim type As Parameter.ParType
-        Dim cs As Integer
-        Dim m As Parameter
+        Dim refIndex As Integer
+        Dim refPar As Parameter
         Dim sensorIdx As Integer
-        Dim S As Sensor
+        Dim sens As Sensor
         If param.Type = Parameter.ParType.MultiType Then
             If param.Ref_Parameter > 0 Then
-                m = CType(Misc.ActDevice.Parameters(param.Ref_Parameter - 1), Parameter)
-                If m.Type = Parameter.ParType.MultiType Then
-                    cs = Configuration(param.Ref_Parameter - 1)
-                    type = m.TypeListArr(cs)
+                refPar = CType(Misc.ActDevice.Parameters(param.Ref_Parameter - 1), Parameter)
+                If refPar.Type = Parameter.ParType.MultiType Then
+                    refIndex = Configuration(param.Ref_Parameter - 1)
+                    type = refPar.TypeListArr(refIndex)
                 Else
                     type = Parameter.ParType.Text
                 End If
             Else
                 type = Parameter.ParType.Text
             End If
-            S = Nothing
+            sens = Nothing
         Else
             type = param.Type
             If param.Ref_Sensor > 0 AndAlso Sensor.Count > 0 Then
                 sensorIdx = param.Ref_Sensor - 1
             Else
                 If param.Ref_Parameter > 0 Then
-                    m = CType(Misc.ActDevice.Parameters(param.Ref_Parameter - 1), Parameter)
-                    cs = Configuration(param.Ref_Parameter - 1)
-                    If cs < m.SensorListArr.Length Then
-                        sensorIdx = m.SensorListArr(cs)
+                    refPar = CType(Misc.ActDevice.Parameters(param.Ref_Parameter - 1), Parameter)
+                    refIndex = Configuration(param.Ref_Parameter - 1)
+                    If refIndex < refPar.SensorListArr.Length Then
+                        sensorIdx = refPar.SensorListArr(refIndex)
                     Else
                         sensorIdx = 0
                     End If
@@ -568,9 +568,9 @@ Imports System.Runtime.Serialization.Formatters.Binary
                 End If
             End If
             If Sensor.Count > 0 Then
-                S = CType(Sensor(sensorIdx), Sensor)
+                sens = CType(Sensor(sensorIdx), Sensor)
             Else
-                S = Nothing
+                sens = Nothing
             End If
         End If
         Select Case type
@@ -587,11 +587,11 @@ Imports System.Runtime.Serialization.Formatters.Binary
             Case Parameter.ParType.Three_Decs
                 Return String.Format("{0:####0.000}", value / 1000.0!)
             Case Parameter.ParType.No_Decs_Temp
-                If (Not S Is Nothing) Then
-                    If (S.TempSensor(Configuration(S.Index - 1) - CType(Misc.ActDevice.Parameters(S.Index - 1), Parameter).Min)) Then
+                If (Not sens Is Nothing) Then
+                    If (sens.TempSensor(Configuration(sens.Index - 1) - CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Min)) Then
                         Return value.ToString()
                     Else
-                        Select Case (Configuration(S.DP - 1))
+                        Select Case (Configuration(sens.DP - 1))
                             Case 0
                                 Return value.ToString()
                             Case 1
@@ -608,11 +608,11 @@ Imports System.Runtime.Serialization.Formatters.Binary
                     Return value.ToString()
                 End If
             Case Parameter.ParType.One_Dec_Temp
-                If (Not S Is Nothing) Then
-                    If (S.TempSensor(Configuration(S.Index - 1) - CType(Misc.ActDevice.Parameters(S.Index - 1), Parameter).Min)) Then
+                If (Not sens Is Nothing) Then
+                    If (sens.TempSensor(Configuration(sens.Index - 1) - CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Min)) Then
                         Return String.Format("{0:#####0.0}", value / 10.0!)
                     Else
-                        Select Case (Configuration(S.DP - 1))
+                        Select Case (Configuration(sens.DP - 1))
                             Case 0
                                 Return value.ToString()
                             Case 1
@@ -644,59 +644,59 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Return value.ToString()
     End Function
     Public Function ValidateSetPoint(ByVal setPnt As SetPoint, ByVal value As String, ByVal defaultValue As Integer) As Integer
-        Dim mp1 As Integer
-        Dim sp1 As Integer
-        Dim s1 As Sensor
-        Dim p1 As Parameter
+        Dim refIndex As Integer
+        Dim sensorIdx As Integer
+        Dim sens As Sensor
+        Dim refPar As Parameter
         If (setPnt.Ref_Sensor > 0 AndAlso Sensor.Count > 0) Then
-            sp1 = setPnt.Ref_Sensor - 1
-            s1 = CType(Sensor(sp1), Sensor)
-            If (CType(Misc.ActDevice.Parameters(s1.Index - 1), Parameter).Type = Parameter.ParType.MultiType) Then
-                mp1 = Configuration(s1.Index - 1)
-                Return ValidateMultiType(setPnt, CType(Misc.ActDevice.Parameters(s1.Index - 1), Parameter).TypeListArr(mp1), value, defaultValue)
+            sensorIdx = setPnt.Ref_Sensor - 1
+            sens = CType(Sensor(sensorIdx), Sensor)
+            If (CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Type = Parameter.ParType.MultiType) Then
+                refIndex = Configuration(sens.Index - 1)
+                Return ValidateMultiType(setPnt, CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).TypeListArr(refIndex), value, defaultValue)
             End If
         Else
             If (setPnt.Ref_Parameter > 0) Then
-                p1 = CType(Misc.ActDevice.Parameters(setPnt.Ref_Parameter - 1), Parameter)
-                If (p1.Type = Parameter.ParType.MultiType) Then
-                    mp1 = Configuration(setPnt.Ref_Parameter - 1)
-                    Return ValidateMultiType(setPnt, p1.TypeListArr(mp1), value, defaultValue)
+                refPar = CType(Misc.ActDevice.Parameters(setPnt.Ref_Parameter - 1), Parameter)
+                If (refPar.Type = Parameter.ParType.MultiType) Then
+                    refIndex = Configuration(setPnt.Ref_Parameter - 1)
+                    Return ValidateMultiType(setPnt, refPar.TypeListArr(refIndex), value, defaultValue)
                 End If
-                mp1 = Configuration(setPnt.Ref_Parameter - 1)
-                If (mp1 < p1.SensorListArr.Length) Then
-                    sp1 = p1.SensorListArr(mp1)
+                refIndex = Configuration(setPnt.Ref_Parameter - 1)
+                If (refIndex < refPar.SensorListArr.Length) Then
+                    sensorIdx = refPar.SensorListArr(refIndex)
                 Else
-                    sp1 = 0
+                    sensorIdx = 0
                 End If
                 If (Sensor.Count > 0) Then
-                    s1 = CType(Sensor(sp1), Sensor)
+                    sens = CType(Sensor(sensorIdx), Sensor)
                 Else
-                    s1 = Nothing
+                    sens = Nothing
                 End If
             Else
-                sp1 = 0
-                s1 = Nothing
+                sensorIdx = 0
+                sens = Nothing
             End If
         End If
-        If (Not s1 Is Nothing) Then
-            If (s1.TempSensor(Configuration(s1.Index - 1) - CType(Misc.ActDevice.Parameters(s1.Index - 1), Parameter).Min)) Then
-                If (Configuration(s1.DP - 1) = 0) Then
-                    Return Validate_No_Decs(setPnt, value, s1, defaultValue)
+        If (Not sens Is Nothing) Then
+            If (sens.TempSensor(Configuration(sens.Index - 1) - CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Min)) Then
+                If (Configuration(sens.DP - 1) = 0) Then
+                    Return Validate_No_Decs(setPnt, value, sens, defaultValue)
                 Else
-                    Return Validate_One_Dec(setPnt, value, s1, defaultValue)
+                    Return Validate_One_Dec(setPnt, value, sens, defaultValue)
                 End If
             Else
-                Select Case (Configuration(s1.DP - 1))
+                Select Case (Configuration(sens.DP - 1))
                     Case 0
-                        Return Validate_No_Decs(setPnt, value, s1, defaultValue)
+                        Return Validate_No_Decs(setPnt, value, sens, defaultValue)
                     Case 1
-                        Return Validate_One_Dec(setPnt, value, s1, defaultValue)
+                        Return Validate_One_Dec(setPnt, value, sens, defaultValue)
                     Case 2
-                        Return Validate_Two_Decs(setPnt, value, s1, defaultValue)
+                        Return Validate_Two_Decs(setPnt, value, sens, defaultValue)
                     Case 3
-                        Return Validate_Three_Decs(setPnt, value, s1, defaultValue)
+                        Return Validate_Three_Decs(setPnt, value, sens, defaultValue)
                     Case Else
-                        Return Validate_No_Decs(setPnt, value, s1, defaultValue)
+                        Return Validate_No_Decs(setPnt, value, sens, defaultValue)
                 End Select
             End If
         Else
@@ -704,52 +704,52 @@ Imports System.Runtime.Serialization.Formatters.Binary
         End If
     End Function
     Public Function FormatSetPoint(ByVal setPnt As SetPoint, ByVal value As Integer) As String
-        Dim mp1 As Integer
-        Dim p1 As Parameter = Nothing
-        Dim sp1 As Integer
-        Dim s1 As Sensor
+        Dim refIndex As Integer
+        Dim refPar As Parameter = Nothing
+        Dim sensorIdx As Integer
+        Dim sens As Sensor
         If (setPnt.Ref_Sensor > 0 AndAlso Sensor.Count > 0) Then
-            sp1 = setPnt.Ref_Sensor - 1
-            s1 = CType(Sensor(sp1), Sensor)
-            If (CType(Misc.ActDevice.Parameters(s1.Index - 1), Parameter).Type = Parameter.ParType.MultiType) Then
-                mp1 = Configuration(s1.Index - 1)
-                Return FormatMultiType(CType(Misc.ActDevice.Parameters(s1.Index - 1), Parameter).TypeListArr(mp1), value)
+            sensorIdx = setPnt.Ref_Sensor - 1
+            sens = CType(Sensor(sensorIdx), Sensor)
+            If (CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Type = Parameter.ParType.MultiType) Then
+                refIndex = Configuration(sens.Index - 1)
+                Return FormatMultiType(CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).TypeListArr(refIndex), value)
             End If
         Else
             If (setPnt.Ref_Parameter > 0) Then
-                p1 = CType(Misc.ActDevice.Parameters(setPnt.Ref_Parameter - 1), Parameter)
-                If (p1.Type = Parameter.ParType.MultiType) Then
-                    mp1 = Configuration(setPnt.Ref_Parameter - 1)
-                    Return FormatMultiType(p1.TypeListArr(mp1), value)
+                refPar = CType(Misc.ActDevice.Parameters(setPnt.Ref_Parameter - 1), Parameter)
+                If (refPar.Type = Parameter.ParType.MultiType) Then
+                    refIndex = Configuration(setPnt.Ref_Parameter - 1)
+                    Return FormatMultiType(refPar.TypeListArr(refIndex), value)
                 End If
-                mp1 = Configuration(setPnt.Ref_Parameter - 1)
-                If (mp1 < p1.SensorListArr.Length) Then
-                    sp1 = p1.SensorListArr(mp1)
+                refIndex = Configuration(setPnt.Ref_Parameter - 1)
+                If (refIndex < refPar.SensorListArr.Length) Then
+                    sensorIdx = refPar.SensorListArr(refIndex)
                 Else
-                    sp1 = 0
+                    sensorIdx = 0
                 End If
                 If (Sensor.Count > 0) Then
-                    s1 = CType(Sensor(sp1), Sensor)
+                    sens = CType(Sensor(sensorIdx), Sensor)
                 Else
-                    s1 = Nothing
+                    sens = Nothing
                 End If
 
             Else
-                sp1 = 0
-                s1 = Nothing
+                sensorIdx = 0
+                sens = Nothing
             End If
         End If
 
 
-        If (Not s1 Is Nothing) Then
-            If (s1.TempSensor(Configuration(s1.Index - 1) - CType(Misc.ActDevice.Parameters(s1.Index - 1), Parameter).Min)) Then
-                If (Configuration(s1.DP - 1) = 0) Then
+        If (Not sens Is Nothing) Then
+            If (sens.TempSensor(Configuration(sens.Index - 1) - CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Min)) Then
+                If (Configuration(sens.DP - 1) = 0) Then
                     Return (value \ 10).ToString()
                 Else
                     Return String.Format("{0:#####0.0}", value / 10.0!)
                 End If
             Else
-                Select Case (Configuration(s1.DP - 1))
+                Select Case (Configuration(sens.DP - 1))
                     Case 0
                         Return value.ToString()
                     Case 1
@@ -767,50 +767,50 @@ Imports System.Runtime.Serialization.Formatters.Binary
         End If
     End Function
     Public Function FormatProcess(ByVal proc As Process, ByVal value As Integer) As String
-        Dim mp1 As Integer
-        Dim p1 As Parameter
-        Dim sp1 As Integer
-        Dim s1 As Sensor
+        Dim refIndex As Integer
+        Dim refPar As Parameter
+        Dim sensorIdx As Integer
+        Dim sens As Sensor
         If (proc.Ref_Sensor > 0 AndAlso Sensor.Count > 0) Then
-            sp1 = proc.Ref_Sensor - 1
-            s1 = CType(Sensor(sp1), Sensor)
-            If (CType(Misc.ActDevice.Parameters(s1.Index - 1), Parameter).Type = Parameter.ParType.MultiType) Then
-                mp1 = Configuration(s1.Index - 1)
-                Return FormatMultiType(CType(Misc.ActDevice.Parameters(s1.Index - 1), Parameter).TypeListArr(mp1), value)
+            sensorIdx = proc.Ref_Sensor - 1
+            sens = CType(Sensor(sensorIdx), Sensor)
+            If (CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Type = Parameter.ParType.MultiType) Then
+                refIndex = Configuration(sens.Index - 1)
+                Return FormatMultiType(CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).TypeListArr(refIndex), value)
             End If
         Else
             If (proc.Ref_Parameter > 0) Then
-                p1 = CType(Misc.ActDevice.Parameters(proc.Ref_Parameter - 1), Parameter)
-                If (p1.Type = Parameter.ParType.MultiType) Then
-                    mp1 = Configuration(proc.Ref_Parameter - 1)
-                    Return FormatMultiType(p1.TypeListArr(mp1), value)
+                refPar = CType(Misc.ActDevice.Parameters(proc.Ref_Parameter - 1), Parameter)
+                If (refPar.Type = Parameter.ParType.MultiType) Then
+                    refIndex = Configuration(proc.Ref_Parameter - 1)
+                    Return FormatMultiType(refPar.TypeListArr(refIndex), value)
                 End If
-                mp1 = Configuration(proc.Ref_Parameter - 1)
-                If (mp1 < p1.SensorListArr.Length) Then
-                    sp1 = p1.SensorListArr(mp1)
+                refIndex = Configuration(proc.Ref_Parameter - 1)
+                If (refIndex < refPar.SensorListArr.Length) Then
+                    sensorIdx = refPar.SensorListArr(refIndex)
                 Else
-                    sp1 = 0
+                    sensorIdx = 0
                 End If
                 If (Sensor.Count > 0) Then
-                    s1 = CType(Sensor(sp1), Sensor)
+                    sens = CType(Sensor(sensorIdx), Sensor)
                 Else
-                    s1 = Nothing
+                    sens = Nothing
                 End If
 
             Else
-                sp1 = 0
-                s1 = Nothing
+                sensorIdx = 0
+                sens = Nothing
             End If
         End If
-        If (Not s1 Is Nothing) Then
-            If (s1.TempSensor(Configuration(s1.Index - 1) - CType(Misc.ActDevice.Parameters(s1.Index - 1), Parameter).Min)) Then
-                If (Configuration(s1.DP - 1) = 0) Then
+        If (Not sens Is Nothing) Then
+            If (sens.TempSensor(Configuration(sens.Index - 1) - CType(Misc.ActDevice.Parameters(sens.Index - 1), Parameter).Min)) Then
+                If (Configuration(sens.DP - 1) = 0) Then
                     Return (value \ 10).ToString()
                 Else
                     Return String.Format("{0:#####0.0}", value / 10.0!)
                 End If
             Else
-                Select Case (Configuration(s1.DP - 1))
+                Select Case (Configuration(sens.DP - 1))
                     Case 0
                         Return value.ToString()
                     Case 1
@@ -829,29 +829,29 @@ Imports System.Runtime.Serialization.Formatters.Binary
     End Function
 
     Private Function ValidateMultiType(ByVal sp As SetPoint, ByVal type As Parameter.ParType, ByVal input As String, ByVal defaultValue As Integer) As Integer
-        Dim sp1 As Integer
-        Dim s1 As Sensor
+        Dim sensorIdx As Integer
+        Dim sens As Sensor
         If (sp.Ref_Sensor > 0 AndAlso Sensor.Count > 0) Then
-            sp1 = sp.Ref_Sensor - 1
-            s1 = CType(Sensor(sp1), Sensor)
+            sensorIdx = sp.Ref_Sensor - 1
+            sens = CType(Sensor(sensorIdx), Sensor)
         ElseIf (Sensor.Count > 0) Then
-            s1 = CType(Sensor(0), Sensor)
+            sens = CType(Sensor(0), Sensor)
         Else
             Return defaultValue
         End If
         Select Case (type)
             Case Parameter.ParType.No_Decs
-                Return Validate_No_Decs(sp, input, s1, defaultValue)
+                Return Validate_No_Decs(sp, input, sens, defaultValue)
             Case Parameter.ParType.One_Dec
-                Return Validate_One_Dec(sp, input, s1, defaultValue)
+                Return Validate_One_Dec(sp, input, sens, defaultValue)
             Case Parameter.ParType.Two_Decs
-                Return Validate_Two_Decs(sp, input, s1, defaultValue)
+                Return Validate_Two_Decs(sp, input, sens, defaultValue)
             Case Parameter.ParType.Three_Decs
-                Return Validate_Three_Decs(sp, input, s1, defaultValue)
+                Return Validate_Three_Decs(sp, input, sens, defaultValue)
             Case Parameter.ParType.Time
-                Return Validate_Time(sp, input, s1, defaultValue)
+                Return Validate_Time(sp, input, sens, defaultValue)
             Case Else
-                Return Validate_No_Decs(sp, input, s1, defaultValue)
+                Return Validate_No_Decs(sp, input, sens, defaultValue)
         End Select
     End Function
     Private Function FormatMultiType(ByVal typ As Parameter.ParType, ByVal value As Integer) As String
