@@ -185,26 +185,26 @@
     Public Property Ref_Sensor_Name() As String
         Get
             ' Expects the parent to be a DeviceFamily2 unless Ref_Sensor is 0.
-            Dim paramFamily2 As DeviceFamily2 = TryCast(m_Parent, DeviceFamily2)
+            Dim parentFamily2 As DeviceFamily2 = TryCast(m_Parent, DeviceFamily2)
 
             ' Ref_Sensor is one-based and 0 means no sensor. A number past the end of the Sensor
             ' list comes back as its text, e.g. 7 with three sensors gives "7".
             If m_Ref_Sensor = 0 Then
                 Return ""
-            ElseIf paramFamily2.Sensor.Count >= m_Ref_Sensor Then
-                Return CType(paramFamily2.Sensor.Item(m_Ref_Sensor - 1), Sensor).Name
+            ElseIf parentFamily2.Sensor.Count >= m_Ref_Sensor Then
+                Return CType(parentFamily2.Sensor.Item(m_Ref_Sensor - 1), Sensor).Name
             Else
                 Return m_Ref_Sensor.ToString
             End If
         End Get
         Set(ByVal value As String)
-            Dim paramFamily2 As DeviceFamily2 = CType(m_Parent, DeviceFamily2)
+            Dim parentFamily2 As DeviceFamily2 = CType(m_Parent, DeviceFamily2)
             ' Dalla stringa ricaviamo il Sensore Index
             m_Ref_Sensor = 0
             ' An unknown name leaves 0; with duplicate names the last match wins because the loop
             ' does not stop.
-            For ind As Integer = 0 To (paramFamily2.Sensor.Count - 1)
-                If (CType(paramFamily2.Sensor.Item(ind), Sensor).Name.Equals(value)) Then m_Ref_Sensor = ind + 1
+            For ind As Integer = 0 To (parentFamily2.Sensor.Count - 1)
+                If (CType(parentFamily2.Sensor.Item(ind), Sensor).Name.Equals(value)) Then m_Ref_Sensor = ind + 1
             Next ind
         End Set
     End Property
@@ -434,17 +434,17 @@
         ' Matches "min to max step stp" anywhere in the text, ignoring case, with dot or comma
         ' decimals. No match returns an empty array, which the ParList setter treats as a plain
         ' entry.
-        Dim m_Regex As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.,]\d+){0,1}( to ){1}[-]{0,1}\d+([.,]\d+){0,1}( step ){1}\d+([.,]\d+){0,1}", Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim rangeRegex As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.,]\d+){0,1}( to ){1}[-]{0,1}\d+([.,]\d+){0,1}( step ){1}\d+([.,]\d+){0,1}", Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim numStr As String = ""
         Dim decStr As String = ""
 
         numDecimali = 0
         ' Find Matches
-        Dim m_Match As System.Text.RegularExpressions.Match = m_Regex.Match(inputStr)
+        Dim rangeMatch As System.Text.RegularExpressions.Match = rangeRegex.Match(inputStr)
         ' Loop through Match items
-        If (m_Match.Success) Then
+        If (rangeMatch.Success) Then
             ' Leggiamo la  stringa di mtch
-            numStr = m_Match.Value
+            numStr = rangeMatch.Value
             ' Commas become dots so the invariant-culture parse below reads "0,5" as 0.5.
             numStr = numStr.Replace(","c, "."c)
 
@@ -533,24 +533,24 @@ End Class
     '----------------------------------------------------------------------------------
     Public Property Ref_Sensor_Name() As String
         Get
-            Dim paramFamily2 As DeviceFamily2 = TryCast(m_Parent, DeviceFamily2)
+            Dim parentFamily2 As DeviceFamily2 = TryCast(m_Parent, DeviceFamily2)
 
             ' Same one-based sensor rule as Parameter.Ref_Sensor_Name: 0 gives "", an index past
             ' the list gives its number as text.
             If (m_Ref_Sensor = 0) Then
                 Return ""
-            ElseIf (paramFamily2.Sensor.Count >= m_Ref_Sensor) Then
-                Return CType(paramFamily2.Sensor.Item(m_Ref_Sensor - 1), Sensor).Name
+            ElseIf (parentFamily2.Sensor.Count >= m_Ref_Sensor) Then
+                Return CType(parentFamily2.Sensor.Item(m_Ref_Sensor - 1), Sensor).Name
             Else
                 Return m_Ref_Sensor.ToString
             End If
         End Get
         Set(ByVal value As String)
-            Dim paramFamily2 As DeviceFamily2 = CType(m_Parent, DeviceFamily2)
+            Dim parentFamily2 As DeviceFamily2 = CType(m_Parent, DeviceFamily2)
             ' Dalla stringa ricaviamo il Sensore Index
             m_Ref_Sensor = 0
-            For ind As Integer = 0 To (paramFamily2.Sensor.Count - 1)
-                If (CType(paramFamily2.Sensor.Item(ind), Sensor).Name.Equals(value)) Then m_Ref_Sensor = ind + 1
+            For ind As Integer = 0 To (parentFamily2.Sensor.Count - 1)
+                If (CType(parentFamily2.Sensor.Item(ind), Sensor).Name.Equals(value)) Then m_Ref_Sensor = ind + 1
             Next ind
         End Set
     End Property

@@ -202,8 +202,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
     'restituisce il valore intero senza decine del setpoint
     Private Function Validate_No_Decs(ByVal sp As SetPoint, ByVal input As String, ByVal tempSensor As Boolean) As Integer
         input = input.Replace(","c, "."c)
-        Dim Numbers As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
+        Dim rgx As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         Dim maxL, minL As Integer
         If (sp.Indexed) Then
             If (VisibleParameters > sp.Min AndAlso sp.Min > 0) Then
@@ -222,13 +222,13 @@ Imports System.Runtime.Serialization.Formatters.Binary
         End If
 
         Dim value As Integer
-        If Matches.Success Then
-            If CDbl(Matches.Value) < minL Then
+        If m.Success Then
+            If CDbl(m.Value) < minL Then
                 value = minL
-            ElseIf CDbl(Matches.Value) > maxL Then
+            ElseIf CDbl(m.Value) > maxL Then
                 value = maxL
             Else
-                value = CInt(Matches.Value)
+                value = CInt(m.Value)
             End If
         Else
             value = minL
@@ -248,17 +248,17 @@ Imports System.Runtime.Serialization.Formatters.Binary
     Private Function Validate_No_Decs(ByVal param As Parameter, ByVal input As String) As Integer
 
         input = input.Replace(","c, "."c)
-        Dim Numbers As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
+        Dim rgx As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
 
-        If Matches.Success Then
-            If CDbl(Matches.Value) < param.Min Then
+        If m.Success Then
+            If CDbl(m.Value) < param.Min Then
                 Return param.Min
             Else
-                If CDbl(Matches.Value) > param.Max Then
+                If CDbl(m.Value) > param.Max Then
                     Return param.Max
                 Else
-                    Return CInt(Matches.Value)
+                    Return CInt(m.Value)
                 End If
             End If
         Else
@@ -268,10 +268,10 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
     'verifica che la stringa da inserire contenga un numero esadecimale
     Private Function ValidateHex(ByVal param As Parameter, ByVal input As String) As Integer
-        Dim Numbers As New System.Text.RegularExpressions.Regex("[0-9a-fA-F]{1,4}")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
-        If Matches.Success Then
-            Return Convert.ToInt32(Matches.Value, 16)
+        Dim rgx As New System.Text.RegularExpressions.Regex("[0-9a-fA-F]{1,4}")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
+        If m.Success Then
+            Return Convert.ToInt32(m.Value, 16)
         Else
             Return param.DefaultValue
         End If
@@ -280,8 +280,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
     'restituisce il valore decuplicato del setpoint
     Private Function Validate_One_Dec(ByVal sp As SetPoint, ByVal input As String, ByVal tempSensor As Boolean) As Integer
         input = input.Replace(","c, "."c)
-        Dim Numbers As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d){0,1}")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
+        Dim rgx As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d){0,1}")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         Dim minL, maxL As Integer
         If (sp.Indexed) Then
             If (VisibleParameters > sp.Min AndAlso sp.Min > 0) Then
@@ -311,14 +311,14 @@ Imports System.Runtime.Serialization.Formatters.Binary
             End If
         End If
         Dim value As Double
-        If Matches.Success Then
-            If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 10 < minL Then
+        If m.Success Then
+            If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 10 < minL Then
                 value = minL
             Else
-                If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 10 > maxL Then
+                If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 10 > maxL Then
                     value = maxL
                 Else
-                    value = Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 10
+                    value = Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 10
                 End If
             End If
         Else
@@ -330,18 +330,18 @@ Imports System.Runtime.Serialization.Formatters.Binary
     'restituisce il valore decuplicato 
     Private Function Validate_One_Dec(ByVal param As Parameter, ByVal input As String) As Integer
         input = input.Replace(","c, "."c)
-        Dim Numbers As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d){0,1}")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
+        Dim rgx As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d){0,1}")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         Dim value As Double
 
-        If Matches.Success Then
-            If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 10 < param.Min Then
+        If m.Success Then
+            If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 10 < param.Min Then
                 value = param.Min
             Else
-                If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 10 > param.Max Then
+                If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 10 > param.Max Then
                     value = param.Max
                 Else
-                    value = Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 10
+                    value = Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 10
                 End If
             End If
         Else
@@ -353,8 +353,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
     'restituisce il valore centuplicato del setpoint
     Private Function Validate_Two_Decs(ByVal sp As SetPoint, ByVal input As String) As Integer
         input = input.Replace(","c, "."c)
-        Dim Numbers As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d{1,2}){0,1}")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
+        Dim rgx As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d{1,2}){0,1}")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         Dim maxL, minL As Integer
         If (sp.Indexed) Then
             If (VisibleParameters > sp.Min AndAlso sp.Min > 0) Then
@@ -373,14 +373,14 @@ Imports System.Runtime.Serialization.Formatters.Binary
         End If
 
         Dim value As Double
-        If Matches.Success Then
-            If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 100 < minL Then
+        If m.Success Then
+            If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 100 < minL Then
                 value = minL
             Else
-                If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 100 > maxL Then
+                If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 100 > maxL Then
                     value = maxL
                 Else
-                    value = Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 100
+                    value = Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 100
                 End If
             End If
         Else
@@ -392,18 +392,18 @@ Imports System.Runtime.Serialization.Formatters.Binary
     'restituisce il valore centuplicato 
     Private Function Validate_Two_Decs(ByVal param As Parameter, ByVal input As String) As Integer
         input = input.Replace(","c, "."c)
-        Dim Numbers As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d{1,2}){0,1}")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
+        Dim rgx As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d{1,2}){0,1}")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         Dim value As Double
 
-        If Matches.Success Then
-            If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 100 < param.Min Then
+        If m.Success Then
+            If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 100 < param.Min Then
                 value = param.Min
             Else
-                If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 100 > param.Max Then
+                If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 100 > param.Max Then
                     value = param.Max
                 Else
-                    value = Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 100
+                    value = Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 100
                 End If
             End If
         Else
@@ -415,8 +415,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
     'restituisce il valore millimplicato del setpoint
     Private Function Validate_Three_Decs(ByVal sp As SetPoint, ByVal input As String) As Integer
         input = input.Replace(","c, "."c)
-        Dim Numbers As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d{1,3}){0,1}")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
+        Dim rgx As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d{1,3}){0,1}")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         Dim minL, maxL As Integer
         If (sp.Indexed) Then
             If (VisibleParameters > sp.Min AndAlso sp.Min > 0) Then
@@ -434,14 +434,14 @@ Imports System.Runtime.Serialization.Formatters.Binary
             maxL = sp.Max
         End If
         Dim value As Double
-        If Matches.Success Then
-            If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 1000 < minL Then
+        If m.Success Then
+            If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 1000 < minL Then
                 value = minL
             Else
-                If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 1000 > maxL Then
+                If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 1000 > maxL Then
                     value = maxL
                 Else
-                    value = Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 1000
+                    value = Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 1000
                 End If
             End If
         Else
@@ -453,18 +453,18 @@ Imports System.Runtime.Serialization.Formatters.Binary
     'restituisce il valore millimplicato 
     Private Function Validate_Three_Decs(ByVal param As Parameter, ByVal input As String) As Integer
         input = input.Replace(","c, "."c)
-        Dim Numbers As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d{1,3}){0,1}")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
+        Dim rgx As New System.Text.RegularExpressions.Regex("[-]{0,1}\d+([.]\d{1,3}){0,1}")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
         Dim value As Double
 
-        If Matches.Success Then
-            If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 1000 < param.Min Then
+        If m.Success Then
+            If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 1000 < param.Min Then
                 value = param.Min
             Else
-                If Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 1000 > param.Max Then
+                If Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 1000 > param.Max Then
                     value = param.Max
                 Else
-                    value = Double.Parse(Matches.Value, Globalization.CultureInfo.InvariantCulture) * 1000
+                    value = Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture) * 1000
                 End If
             End If
         Else
@@ -477,16 +477,16 @@ Imports System.Runtime.Serialization.Formatters.Binary
     Private Function Validate_Time(ByVal param As Parameter, ByVal input As String) As Integer
         Dim time As String() = {"", ""}
         Dim val As Integer
-        Dim Numbers As New System.Text.RegularExpressions.Regex("(\d{1,2}[.]){0,1}[012345]{0,1}\d")
-        Dim Matches As System.Text.RegularExpressions.Match = Numbers.Match(input)
+        Dim rgx As New System.Text.RegularExpressions.Regex("(\d{1,2}[.]){0,1}[012345]{0,1}\d")
+        Dim m As System.Text.RegularExpressions.Match = rgx.Match(input)
 
-        If Matches.Success Then
+        If m.Success Then
 
-            If Matches.Value.Contains(".") Then
-                time = Matches.Value.Split("."c)
+            If m.Value.Contains(".") Then
+                time = m.Value.Split("."c)
                 val = CInt(time(1)) + CInt(time(0)) * 60
             Else
-                time(0) = Matches.Value
+                time(0) = m.Value
                 val = CInt(time(0))
             End If
             If val < param.Min Then

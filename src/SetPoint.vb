@@ -142,15 +142,15 @@ Public Class SetPoint
 
     Public Property Ref_Sensor_Name() As String
         Get
-            Dim m_Parent2Family = TryCast(Me.m_Parent, DeviceFamily2)
+            Dim parentFamily2 = TryCast(Me.m_Parent, DeviceFamily2)
             ' Ref_Sensor is 1-based and 0 means no sensor, which returns "" without touching the
             ' parent.
             If m_Ref_Sensor = 0 Then Return ""
             ' posso popolare da una configurazione su file senza parent e settaggio
             ' globale sensori
-            If m_Parent2Family.Sensor.Count >= m_Ref_Sensor Then
+            If parentFamily2.Sensor.Count >= m_Ref_Sensor Then
                 ' ok valida
-                Return CType(m_Parent2Family.Sensor(m_Ref_Sensor - 1), Sensor).Name
+                Return CType(parentFamily2.Sensor(m_Ref_Sensor - 1), Sensor).Name
             Else
                 ' An index beyond the parent's sensors comes back as the number itself, e.g. 7
                 ' with five sensors gives "7".
@@ -158,13 +158,13 @@ Public Class SetPoint
             End If
         End Get
         Set(ByVal value As String)
-            Dim m_Parent2Family = CType(Me.m_Parent, DeviceFamily2)
+            Dim parentFamily2 = CType(Me.m_Parent, DeviceFamily2)
             ' trovo indice come da visible.
             Me.m_Ref_Sensor = 0
             ' An unknown name leaves Ref_Sensor at 0, and the loop does not stop, so with
             ' duplicate names the last match wins.
-            For i As Integer = 0 To m_Parent2Family.Sensor.Count - 1
-                If CType(m_Parent2Family.Sensor(i), Sensor).Name.Equals(value) Then
+            For i As Integer = 0 To parentFamily2.Sensor.Count - 1
+                If CType(parentFamily2.Sensor(i), Sensor).Name.Equals(value) Then
                     Me.m_Ref_Sensor = i + 1
                 End If
             Next

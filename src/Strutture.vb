@@ -160,26 +160,26 @@ Public Class Device
     Public ReadOnly Property VisibleSetPoints() As Int32
         Get
             Dim i As Int32 = 0
-            Dim rit As Int32 = 0
+            Dim count As Int32 = 0
             While i <= SetPoints.Count - 1
-                If CType(SetPoints(i), SetPoint).Visible Then rit += 1
+                If CType(SetPoints(i), SetPoint).Visible Then count += 1
                 i += 1
             End While
-            Return rit
+            Return count
         End Get
     End Property
 
     Public ReadOnly Property VisibleParameters() As Int32
         Get
             Dim i As Int32 = 0
-            Dim rit As Int32 = 0
+            Dim count As Int32 = 0
             While i <= Parameters.Count - 1
                 ' A parameter counts as visible when its Type is not Undefined; setpoints use
                 ' their Visible flag instead.
-                If Not CType(Parameters(i), Parameter).Type = Parameter.ParType.Undefined Then rit += 1
+                If Not CType(Parameters(i), Parameter).Type = Parameter.ParType.Undefined Then count += 1
                 i += 1
             End While
-            Return rit
+            Return count
         End Get
     End Property
 
