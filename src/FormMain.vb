@@ -48,7 +48,7 @@ Public Class FormMain
         ComboCOM.SelectedItem = s.COM
         ComboBaudRate.SelectedItem = s.BaudRate
         CheckAuto.Checked = s.AutoBaudRate
-        NumSlaveID.Value = Math.Max(0, Math.Min(255, s.ID))
+        NumSlaveID.Value = Math.Max(NumSlaveID.Minimum, Math.Min(NumSlaveID.Maximum, s.ID))
         CheckLanguage()
         ' The device editor lists this folder, so it has to be there.
         Directory.CreateDirectory(Misc.DevicePath)
