@@ -105,7 +105,7 @@ Public Class FormMain
                 End If
                 If i < dev.ToolTips.Count Then
                     For Each cell As DataGridViewCell In row.Cells
-                        cell.ToolTipText = CType(dev.ToolTips(i), Tooltip).a
+                        cell.ToolTipText = CType(dev.ToolTips(i), Tooltip).Text
                     Next
                 End If
             End If

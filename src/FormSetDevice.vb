@@ -133,7 +133,7 @@ Public Class FormSetDevice
 
                 ' The column Name "Bitmap" is tested by ClickGrid to pick a file and by
                 ' MouseClickGrid to clear it.
-                DeviceGridView.Columns.Add(CreateImageONColumn)
+                DeviceGridView.Columns.Add(CreateImageColumn)
 
             End If
 
@@ -341,7 +341,7 @@ Public Class FormSetDevice
 
     End Sub
 
-    Private Function CreateImageONColumn() As DataGridViewImageColumn
+    Private Function CreateImageColumn() As DataGridViewImageColumn
         Dim ImageCol As New DataGridViewImageColumn
 
         ImageCol.DataPropertyName = "Bitmap"

@@ -12,7 +12,7 @@ Public Class Tooltip
     <NonSerialized()>
     Private Shared cultureName As String = Thread.CurrentThread.CurrentUICulture.Name.PadRight(2)
 
-    Public ReadOnly Property a As String
+    Public ReadOnly Property Text As String
         Get
             ' Only the two-letter prefix is matched, e.g. "it-IT" gives 1, and an unlisted culture
             ' such as "pt-BR" gives -1 and falls back to English.
